@@ -263,7 +263,7 @@ Public Class FormHipermarket
     End If
     ' NT 5 covers Windows 2000 and XP, which get a plain http link. The "System operacyjny"
     ' setting below overrides this, and the later check wins.
-    If Environment.OSVersion.VersionString.Substring(0, 22) = "Microsoft Windows NT 5" Then
+    If Environment.OSVersion.VersionString.StartsWith("Microsoft Windows NT 5") Then
       Link = Link.Replace("https://", "http://")
     End If
     If OdczytParam("Zabezpieczenia", "System operacyjny", "") = "Stary Windows" Then

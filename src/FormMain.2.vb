@@ -1,7 +1,7 @@
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         OknoGlowne = Me
         Me.Icon = My.Resources.Icon
         IkonaTray.Icon = My.Resources.IconTray

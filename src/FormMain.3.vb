@@ -170,7 +170,7 @@ Partial Public Class FormMain
         Else
             StrSrvAdres = StrSrvUpdater.Trim
         End If
-        If Environment.OSVersion.VersionString.Substring(0, 22) = "Microsoft Windows NT 5" Then
+        If Environment.OSVersion.VersionString.StartsWith("Microsoft Windows NT 5") Then
             StrSrvAdres = StrSrvAdres.Replace("https://", "http://")
         End If
 

@@ -287,7 +287,7 @@ Partial Public Class FormMain
                 End If
                 Dim webclient As WebClient
                 Dim LinkUpdate As String = tpath & "\" & Link.Substring(Link.LastIndexOf("/") + 1)
-                If (Environment.OSVersion.VersionString.Substring(0, 22) = "Microsoft Windows NT 5") Then
+                If (Environment.OSVersion.VersionString.StartsWith("Microsoft Windows NT 5")) Then
                     Link = Link.Replace("https://", "http://")
                 End If
                 If (OdczytParam("Zabezpieczenia", "System operacyjny", "") = "Stary Windows") Then
@@ -393,7 +393,7 @@ Partial Public Class FormMain
         PokazUkryjStanOperacji()
     End Sub
 
-    Private Sub FormMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub FormMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If (e.CloseReason = CloseReason.WindowsShutDown) Then
             ZakonczIZamknij()

@@ -381,7 +381,7 @@ Partial Public Class FormMain
     Private DataSprawdzLic As Date
     Private HasloKonf As String
     Private WersjaKCFZMinutami As Boolean
-    Private StatusyOk() As String
+    Private StatusyOk(18) As String
     'informacje na potrzeby autoaktualizacji
     Friend LicenseInfo As String
 

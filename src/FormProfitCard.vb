@@ -198,7 +198,7 @@ Public Class FormProfitCard
         Else
             ' "Microsoft Windows NT 5" is 22 characters; this only warns and does not change the
             ' saved address.
-            If Environment.OSVersion.VersionString.Substring(0, 22) = "Microsoft Windows NT 5" And ComboAdresSerwera.Text.Contains("https://") Then
+            If Environment.OSVersion.VersionString.StartsWith("Microsoft Windows NT 5") And ComboAdresSerwera.Text.Contains("https://") Then
                 MessageBox.Show("Posiadasz nieaktualny system operacyjny, który nie wspiera nowych metod szyfrowania - komunikacja z serwerem Profitcardu, będzie wykonywana metodą nieszyfrowaną", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
             ' A failed refresh of the main window is ignored so the window still closes.

@@ -35,7 +35,7 @@ Class Licensing
     Private Losuj As New Random
 
     Sub New()
-        If Environment.OSVersion.VersionString.Substring(0, 22) = "Microsoft Windows NT 5" Then
+        If Environment.OSVersion.VersionString.StartsWith("Microsoft Windows NT 5") Then
             UrlBase = UrlBase.Replace("https://", "http://")
         End If
         If OdczytParam("Zabezpieczenia", "System operacyjny", "") = "Stary Windows" Then

@@ -6,13 +6,13 @@ Imports System.Text
 Imports System.Security.Cryptography
 
 Module ModuleFunkcje
-    Friend NazwaApl As String                           'Nazwa aplikacji; zmiana tej nazwy spowodowuje zmianę scieżki do klucza w rejestrze (HKEY_USERS\Software\PELRIMEX\NazwaApl\)
-    Friend NazwaStarejApl As String                     'Nazwa starej aplikacji przed zmianą nazwy - wartość używana do odczytu parametrów z wartością domyślną i kolejnością szukania(najpierw w drzewie w rejestrze dla nowej nazwy aplikacji dla wartości domyślnych brak w drzewie rejestru dla nowej nazwy, sprawdzenie typu aplikacji)
+    Friend NazwaApl As String = "CALVINEX Transfer"                         'Nazwa aplikacji; zmiana tej nazwy spowodowuje zmianę scieżki do klucza w rejestrze (HKEY_USERS\Software\PELRIMEX\NazwaApl\)
+    Friend NazwaStarejApl As String = "MR Transfer"                   'Nazwa starej aplikacji przed zmianą nazwy - wartość używana do odczytu parametrów z wartością domyślną i kolejnością szukania(najpierw w drzewie w rejestrze dla nowej nazwy aplikacji dla wartości domyślnych brak w drzewie rejestru dla nowej nazwy, sprawdzenie typu aplikacji)
     Friend NazwaProgramuMag As String                   'Nazwa programu magazynowego, do tej aplikacji będzie wysyłane
     Friend Dzialaj As Boolean                           'Zmienna w postaci True/False - informująca, czy aplikacja wewnetrzne dodatki itp mogą nadal działać (np. gdy program ma się automatycznie zamknąć)
     Friend Zamykaj As Boolean                           'Zmienna w postaci True/False - True informuje ze aplikacja została zlecona do zamknięcia - powstał wyjątek dot. zamykania
     Friend OknoGlowne As FormMain                       'Kontrolka forma głównego
-    Friend DataProdukcji As DateTime                    'Data ostatniej produkcji, wykorzystane w programach bez licencjonowania produkcyjności 
+    Friend DataProdukcji As DateTime = IO.File.GetLastWriteTime(Reflection.Assembly.GetExecutingAssembly.Location)                  'Data ostatniej produkcji, wykorzystane w programach bez licencjonowania produkcyjności 
     Friend WartoscCzasuPonawianiaLicencji As Int32
     Friend LiczBladBazy As Int32
     Friend LiczBladProfitCard As Int32

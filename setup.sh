@@ -1,0 +1,25 @@
+# Sourced by test.sh and run.sh: Debian packages, the ODBC drivers (MariaDB under the MySQL driver
+# names, the stand-in in stubs/odbc), MariaDB started, the stand-in copier built, and a display.
+need=""
+for p in mono-complete xvfb xdotool unixodbc unixodbc-dev odbc-mariadb mariadb-server python3-aiosmtpd \
+         gcc libsqlite3-dev libsqliteodbc; do
+  dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
+done
+if [ -n "$need" ]; then
+  apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q $need
+fi
+for d in "MySQL ODBC 5.1 Driver" "MySQL ODBC 3.51 Driver"; do
+  printf '[%s]\nDriver=/usr/lib/x86_64-linux-gnu/odbc/libmaodbc.so\n' "$d" | odbcinst -i -d -r >/dev/null
+done
+bash stubs/odbc/install.sh
+if ! mysqladmin ping >/dev/null 2>&1; then
+  (service mariadb start || service mysql start) >/dev/null
+fi
+mysql -e "CREATE USER IF NOT EXISTS 'sklep'@'localhost' IDENTIFIED BY 'sklep'; GRANT ALL ON *.* TO 'sklep'@'localhost';"
+dotnet build stubs/dbf-sklep-zaldazo -o src/bin/Debug/net48 -v q -nologo
+if [ -z "${DISPLAY:-}" ]; then
+  Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  export DISPLAY=:77
+  sleep 1
+fi
+export MONO_IOMAP=all

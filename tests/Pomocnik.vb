@@ -1,0 +1,76 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: a clean settings tree, the program's private members, and answers to the
+''' windows that the program opens while a test waits.
+''' </summary>
+Friend Module Pomocnik
+
+    Friend Widziane As New List(Of String)
+    Private Reakcja As Func(Of Form, Boolean)
+    Private WithEvents Zegar As Timer
+    Private ReadOnly Obsluzone As New HashSet(Of Form)
+
+    Friend Sub Wyczysc()
+        Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\PELRIMEX", False)
+        Zamykaj = False : Dzialaj = False : NazwaProgramuMag = Nothing
+        WartoscCzasuPonawianiaLicencji = 0 : LiczBladBazy = 0 : LiczBladProfitCard = 0
+        Widziane.Clear() : Obsluzone.Clear()
+    End Sub
+
+    ''' <summary>Answers each window that opens with the given reaction (True: answered).</summary>
+    Friend Sub Odpowiadaj(ByVal Co As Func(Of Form, Boolean))
+        Reakcja = Co
+        If Zegar Is Nothing Then Zegar = New Timer With {.Interval = 150}
+        Zegar.Enabled = True
+    End Sub
+
+    Private Sub Zegar_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Zegar.Tick
+        For Each Okno As Form In Application.OpenForms.Cast(Of Form).ToList
+            If Okno.Visible AndAlso Not Obsluzone.Contains(Okno) AndAlso Not TypeOf Okno Is FormMain Then
+                Dim Opis As String = Okno.GetType.Name & "|" & Okno.Text & "|" & TekstKomunikatu(Okno)
+                If Reakcja IsNot Nothing AndAlso Reakcja(Okno) Then
+                    Obsluzone.Add(Okno) : Widziane.Add(Opis)
+                End If
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The text of a MessageBox window (Mono keeps it in a private field).</summary>
+    Friend Function TekstKomunikatu(ByVal Okno As Form) As String
+        For Each Pole As FieldInfo In Okno.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If Pole.FieldType Is GetType(String) AndAlso Pole.Name.ToLower.Contains("text") Then Return CStr(Pole.GetValue(Okno))
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>Closes a MessageBox with the given answer; False for other windows.</summary>
+    Friend Function Komunikat(ByVal Okno As Form, ByVal Odpowiedz As DialogResult) As Boolean
+        If Not Okno.GetType.Name.Contains("MessageBox") Then Return False
+        Okno.DialogResult = Odpowiedz
+        Return True
+    End Function
+
+    Friend Sub Czekaj(ByVal Warunek As Func(Of Boolean), Optional ByVal Sekundy As Integer = 20)
+        Dim Koniec As Date = Now.AddSeconds(Sekundy)
+        While Not Warunek() AndAlso Now < Koniec
+            Application.DoEvents() : Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    Friend Function Wywolaj(ByVal Obiekt As Object, ByVal Metoda As String, ParamArray Argumenty() As Object) As Object
+        Return Obiekt.GetType.GetMethod(Metoda, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(Obiekt, Argumenty)
+    End Function
+
+    Friend Function Pole(ByVal Obiekt As Object, ByVal Nazwa As String) As Object
+        Return Obiekt.GetType.GetField(Nazwa, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Obiekt)
+    End Function
+
+    Friend Sub UstawPole(ByVal Obiekt As Object, ByVal Nazwa As String, ByVal Wartosc As Object)
+        Obiekt.GetType.GetField(Nazwa, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Obiekt, Wartosc)
+    End Sub
+
+End Module
