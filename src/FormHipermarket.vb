@@ -13,9 +13,8 @@ Public Class FormHipermarket
     TextPort.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Port serwera bazy danych programu " & NazwaProgramuMagKonf, "")
     TextBaza.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Baza danych programu " & NazwaProgramuMagKonf, "")
     TextUser.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu " & NazwaProgramuMagKonf, "Admin")
-    ' This key uses NazwaProgramuMag, not NazwaProgramuMagKonf, so it must match the name used
-    ' when saving the driver.
-    Dim TestCombo As String = OdczytParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu " & NazwaProgramuMag, "")
+    ' The driver is read and saved under the Hipermarket key, the one that DajPolaczenie reads.
+    Dim TestCombo As String = OdczytParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu " & NazwaProgramuMagKonf, "")
     ' The stored driver name looks like "MySQL ODBC 5.1 Driver", so "5.1" sits at index 11. An
     ' empty or unknown value falls back to 3.51.
     If TestCombo.IndexOf("5.1") > 0 Then
@@ -136,7 +135,7 @@ Public Class FormHipermarket
       ZapiszParam("Konfiguracja połączenia z bazą danych", "Baza danych programu " & NazwaProgramuMagKonf, TextBaza.Text)
       ZapiszParam("Konfiguracja połączenia z bazą danych", "Port serwera bazy danych programu " & NazwaProgramuMagKonf, TextPort.Text)
       ZapiszParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu " & NazwaProgramuMagKonf, TextUser.Text.Trim)
-      ZapiszParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu " & NazwaProgramuMag, "MySQL ODBC " & ComboWersjaMysqlOdbc.Text & " Driver")
+      ZapiszParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu " & NazwaProgramuMagKonf, "MySQL ODBC " & ComboWersjaMysqlOdbc.Text & " Driver")
       Dim Szyfr As New Szyfrowanie
       Try
         ' If encryption fails, the previous password entry stays and every other setting is still

@@ -242,7 +242,7 @@ Partial Public Class FormMain
         CzyNazwa = True
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Typ (Towar/Usługa/Opakowanie)", "False") = "True" Then CzyTyp = True
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Czy podlega rabatowaniu/naliczaniu punktów", "False") = "True" Then CzyRabatowanie = True
-        If OdczytParam("Konfiguracja połączenia z bazą danych", "Wykluczenia towarów z systemu lojalnościowego", "wg KC-Firma") = "wg MR-Transfer" Then Wykluczajto = True
+        If OdczytParam("Konfiguracja połączenia z bazą danych", "Wykluczenia towarów z systemu lojalnościowego", "wg KC-Firma") = "wg CALVINEX-Transfer" Then Wykluczajto = True
 
         CzyPOSsMA = False
         CzyParagonInbox = False
@@ -1781,7 +1781,7 @@ Partial Public Class FormMain
                             & vbCrLf & "WHERE p.id = " & ReceiptReaderEx.Item("id") _
                             & vbCrLf & "  AND p.nrFiskDruk = " & ReceiptReaderEx.Item("nrFiskDruk") _
                             & vbCrLf & "  AND p.nrParFisk = " & ReceiptReaderEx.Item("nrParFisk") _
-                            & vbCrLf & "  AND p.dataWystawienia = '" & ReceiptReaderEx.Item("kluczDataWystawieia") & "'" _
+                            & vbCrLf & "  AND p.dataWystawienia = '" & CDate(ReceiptReaderEx.Item("kluczDataWystawieia")).ToString("yyyy-MM-dd") & "'" _
                             & vbCrLf
 
                     ElseIf NazwaProgramuMag = "Sklep Zaldazo" Then

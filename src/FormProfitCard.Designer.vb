@@ -33,6 +33,7 @@ Partial Class FormProfitCard
         Me.ComboAdresSerwera = New System.Windows.Forms.ComboBox
         Me.ButAnuluj = New System.Windows.Forms.Button
         Me.ButOK = New System.Windows.Forms.Button
+        Me.ButTest = New System.Windows.Forms.Button
         Me.GroupBox2 = New System.Windows.Forms.GroupBox
         Me.TimerStartu = New System.Windows.Forms.Timer(Me.components)
         Me.GroupBox1.SuspendLayout()
@@ -150,6 +151,16 @@ Partial Class FormProfitCard
         Me.ButOK.Text = "OK"
         Me.ButOK.UseVisualStyleBackColor = True
         '
+        'ButTest
+        '
+        Me.ButTest.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButTest.Location = New System.Drawing.Point(252, 206)
+        Me.ButTest.Name = "ButTest"
+        Me.ButTest.Size = New System.Drawing.Size(75, 23)
+        Me.ButTest.TabIndex = 14
+        Me.ButTest.Text = "Test"
+        Me.ButTest.UseVisualStyleBackColor = True
+        '
         'GroupBox2
         '
         Me.GroupBox2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
@@ -179,6 +190,7 @@ Partial Class FormProfitCard
         Me.Controls.Add(Me.GroupDB)
         Me.Controls.Add(Me.ButAnuluj)
         Me.Controls.Add(Me.ButOK)
+        Me.Controls.Add(Me.ButTest)
         Me.MinimumSize = New System.Drawing.Size(402, 280)
         Me.Name = "FormProfitCard"
         Me.Text = "Konfiguracja połączenia z serwerem ProfitCard"
@@ -199,6 +211,7 @@ Partial Class FormProfitCard
     Friend WithEvents ComboAdresSerwera As System.Windows.Forms.ComboBox
     Friend WithEvents ButAnuluj As System.Windows.Forms.Button
     Friend WithEvents ButOK As System.Windows.Forms.Button
+    Friend WithEvents ButTest As System.Windows.Forms.Button
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents NumericOkresSprawdz As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label1 As System.Windows.Forms.Label

@@ -34,7 +34,7 @@ Public Class FormProfitCard
     ''' <summary>
     ''' Sends one GetCardDetails request for a sample card and reports what the server answered.
     ''' </summary>
-    Private Sub ButTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButTest.Click
 
         Try
 

@@ -1,0 +1,81 @@
+Imports System.Data.Odbc
+
+''' <summary>Transfers from a Hipermarket database on the MariaDB server (job 8) and its window (job 17).</summary>
+Public Class HipermarketTests
+
+    Private Const Polaczenie As String = "Driver={MySQL ODBC 5.1 Driver};Server=localhost;User=sklep;Password=sklep;Option=3;"
+
+    Friend Shared Sub UtworzBaze(ByVal ParamArray Dane() As String)
+        Using Con As New OdbcConnection(Polaczenie)
+            Con.Open()
+            For Each Sql As String In {"DROP DATABASE IF EXISTS hipermarket_test", "CREATE DATABASE hipermarket_test", "USE hipermarket_test",
+                "CREATE TABLE ParagonyNaglowki (id INT, nrParFisk INT, nrFiskDruk INT, dataWystawienia DATE, czasWystawienia TIME, wartosc INT, idKli VARCHAR(20))",
+                "CREATE TABLE ParagonyPozycje (id INT, nrParFisk INT, nrFiskDruk INT, dataWystawienia DATE, plu INT, ilosc INT, cena INT, wartosc INT, kaucja INT)",
+                "CREATE TABLE Towarowy (plu INT, kodPask VARCHAR(20), nazwa VARCHAR(40), idKateg INT)",
+                "CREATE TABLE Towary (plu INT, blokada INT)",
+                "CREATE TABLE Kategorie (id INT, nazwa VARCHAR(40))",
+                "CREATE TABLE ListaTowarowRabatowych (plu INT, idRap INT, deleted INT)",
+                "INSERT INTO Kategorie VALUES (3, 'Napoje'), (4, 'Kaucje')",
+                "INSERT INTO Towarowy VALUES (10, '5901234123457', 'Woda', 3), (11, '5900000000011', 'Sok', 3), (12, '12', 'Butelka', 4)",
+                "INSERT INTO Towary VALUES (10, 0), (11, 0), (12, 1)",
+                "INSERT INTO ListaTowarowRabatowych VALUES (11, 11, 0)"}.Concat(Dane)
+                Using Cmd As New OdbcCommand(Sql, Con)
+                    Cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Friend Shared Sub Konfiguruj(ByVal AdresProfitCard As String)
+        Dim Szyfr As New Szyfrowanie
+        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Serwer bazy danych programu Hipermarket", "localhost")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Baza danych programu Hipermarket", "hipermarket_test")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu Hipermarket", "sklep")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu Hipermarket", Szyfr.Encrypt("sklep"))
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu Hipermarket", "MySQL ODBC 5.1 Driver")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Data początkowa", "2026-01-01")
+        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Adres serwera ProfitCard", AdresProfitCard)
+        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Identyfikator placówki", "7")
+        ZapiszParam("Dane klienta", "Nazwa firmy", "Sklep Testowy")
+        ZapiszParam("Dane klienta", "NIP", "1234563218")
+    End Sub
+
+    ''' <summary>Starts the program as the tray start does and lets its timer send.</summary>
+    Friend Shared Function Uruchom() As FormMain
+        Dim Glowne As New FormMain
+        Glowne.Show()
+        UstawPole(Glowne, "DataSprawdzLic", Now)
+        Return Glowne
+    End Function
+
+    <Fact>
+    Public Sub WysylaNowyParagonZKartaIPrzesuwaOstatnieIdDrukarki()
+        Wyczysc()
+        UtworzBaze("INSERT INTO ParagonyNaglowki VALUES (1, 101, 1, '2026-12-01', '10:20:30', 1234, '2000000000011'), (2, 102, 1, '2026-12-01', '10:25:00', 500, ''), (1, 201, 2, '2026-12-02', '08:00:00', 234, '2000000000028')",
+                   "INSERT INTO ParagonyPozycje VALUES (1, 101, 1, '2026-12-01', 10, 2000, 500, 1000, 0), (1, 101, 1, '2026-12-01', 11, 1000, 234, 234, 0), (2, 102, 1, '2026-12-01', 10, 1000, 500, 500, 0), (1, 201, 2, '2026-12-02', 11, 1000, 234, 234, 0)")
+        Using ProfitCard As New Serwer("profitcard_server.py", 18181)
+            Konfiguruj(ProfitCard.Adres)
+            ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Czy podlega rabatowaniu/naliczaniu punktów", "True")
+            Dim Glowne As FormMain = Uruchom()
+            Try
+                Czekaj(Function() OdczytParam("Transmisja Paragonów z kartami klienta", "Hipermarket: hipermarket_test", "Identyfikator ostatniego paragonu dla drukarki 2", "") <> "")
+                Dim Wyslane As String = ProfitCard.Pobierz("/transactions")
+                Assert.Equal("1", OdczytParam("Transmisja Paragonów z kartami klienta", "Hipermarket: hipermarket_test", "Identyfikator ostatniego paragonu dla drukarki 1", ""))
+                Assert.Contains("2000000000011", Wyslane)
+                Assert.Contains("""10.00000""", Wyslane)
+                Assert.Contains("""12.34000""", Wyslane)
+                Assert.Contains("""101/1""", Wyslane)
+                Assert.Contains("""2000000000028""", Wyslane)
+                Assert.DoesNotContain("102/1", Wyslane)
+
+                ' A second run finds nothing new.
+                Wywolaj(Glowne, "Wysylaj")
+                Assert.Equal(Wyslane, ProfitCard.Pobierz("/transactions"))
+            Finally
+                Wywolaj(Glowne, "ZakonczIZamknij")
+            End Try
+        End Using
+    End Sub
+
+End Class
