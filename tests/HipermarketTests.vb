@@ -54,7 +54,7 @@ Public Class HipermarketTests
         Wyczysc()
         UtworzBaze("INSERT INTO ParagonyNaglowki VALUES (1, 101, 1, '2026-12-01', '10:20:30', 1234, '2000000000011'), (2, 102, 1, '2026-12-01', '10:25:00', 500, ''), (1, 201, 2, '2026-12-02', '08:00:00', 234, '2000000000028')",
                    "INSERT INTO ParagonyPozycje VALUES (1, 101, 1, '2026-12-01', 10, 2000, 500, 1000, 0), (1, 101, 1, '2026-12-01', 11, 1000, 234, 234, 0), (2, 102, 1, '2026-12-01', 10, 1000, 500, 500, 0), (1, 201, 2, '2026-12-02', 11, 1000, 234, 234, 0)")
-        Using ProfitCard As New Serwer("profitcard_server.py", 18181)
+        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard)
             Konfiguruj(ProfitCard.Adres)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Czy podlega rabatowaniu/naliczaniu punktów", "True")
             Dim Glowne As FormMain = Uruchom()

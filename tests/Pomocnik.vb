@@ -10,6 +10,10 @@ Imports Microsoft.Win32
 Friend Module Pomocnik
 
     Friend Widziane As New List(Of String)
+    Private ReadOnly PortBazowy As Integer = CInt(If(Environment.GetEnvironmentVariable("MRT_TEST_PORTS"), "18000"))
+    Friend ReadOnly PortProfitCard As Integer = PortBazowy + 181
+    Friend ReadOnly PortLicencji As Integer = PortBazowy + 282
+    Friend ReadOnly PortPoczty As Integer = PortBazowy + 525
     Private Reakcja As Func(Of Form, Boolean)
     Private WithEvents Zegar As Timer
     Private ReadOnly Obsluzone As New HashSet(Of Form)
