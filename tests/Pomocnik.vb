@@ -19,10 +19,25 @@ Friend Module Pomocnik
     Private ReadOnly Obsluzone As New HashSet(Of Form)
 
     Friend Sub Wyczysc()
-        Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\PELRIMEX", False)
+        ' Mono keeps each opened key in memory under the exact path text, so the values are cleared one by one
+        ' through the paths that the program itself opens (ZapiszParam, OdczytParam).
+        Dim Baza As String = "SOFTWARE\\PELRIMEX\\" & NazwaApl
+        For Each Grupa As String In Registry.CurrentUser.CreateSubKey(Baza).GetSubKeyNames
+            WyczyscKlucz(Baza & "\\" & Grupa)
+            For Each PodGrupa As String In Registry.CurrentUser.OpenSubKey(Baza & "\\" & Grupa).GetSubKeyNames
+                WyczyscKlucz(Baza & "\\" & Grupa & "\\" & PodGrupa)
+            Next
+        Next
         Zamykaj = False : Dzialaj = False : NazwaProgramuMag = Nothing
         WartoscCzasuPonawianiaLicencji = 0 : LiczBladBazy = 0 : LiczBladProfitCard = 0
         Widziane.Clear() : Obsluzone.Clear()
+    End Sub
+
+    Private Sub WyczyscKlucz(ByVal Sciezka As String)
+        Dim Klucz As RegistryKey = Registry.CurrentUser.CreateSubKey(Sciezka)
+        For Each Nazwa As String In Klucz.GetValueNames
+            Klucz.DeleteValue(Nazwa)
+        Next
     End Sub
 
     ''' <summary>Answers each window that opens with the given reaction (True: answered).</summary>
