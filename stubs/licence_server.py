@@ -23,7 +23,8 @@ request for the name with the other of those two extensions is served the same f
 
 CONNECT (https through the proxy) is answered 502: the program must use http
 (setting [Zabezpieczenia] "System operacyjny" = "Stary Windows").
-Other proxied hosts are answered 502 too (nothing is forwarded).
+POSTs for other proxied hosts (the http entries of the ProfitCard address list) are
+handed to the URL given with --forward (the ProfitCard stand-in); without it, 502.
 """
 
 import argparse
@@ -35,6 +36,8 @@ import threading
 import time
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 from urllib.parse import urlsplit, unquote, quote
+from urllib.error import HTTPError
+from urllib.request import ProxyHandler, Request, build_opener
 
 FAKE_HOST = "www.licensing.example"
 CHECK_PATH = "/License/Check/1"
@@ -114,10 +117,24 @@ class Handler(BaseHTTPRequestHandler):
         self.send_body(502, b"https not served by the licence stand-in; use http\n", "text/plain")
         self.close_connection = True
 
+    def relay(self, raw):
+        """Hands a request for another host (the ProfitCard list's http entries) to --forward."""
+        req = Request(self.server.forward, data=raw, method=self.command,
+                      headers={"Content-Type": self.headers.get("Content-Type", "")})
+        try:
+            with build_opener(ProxyHandler({})).open(req, timeout=15) as r:
+                code, body, ctype = r.status, r.read(), r.headers.get("Content-Type", "")
+        except HTTPError as e:
+            code, body, ctype = e.code, e.read(), e.headers.get("Content-Type", "")
+        self.log("-> relayed to %s: %d" % (self.server.forward, code))
+        self.send_body(code, body, ctype)
+
     def do_POST(self):
         n = int(self.headers.get("Content-Length") or 0)
         raw = self.rfile.read(n) if n > 0 else b""
         host, path = self.target()
+        if self.foreign(host) and self.server.forward:
+            return self.relay(raw)
         if self.foreign(host) or path.rstrip("/").lower() != CHECK_PATH.lower():
             self.log("-> 502/404 not the licence check")
             return self.send_body(502 if self.foreign(host) else 404, b"not served\n", "text/plain")
@@ -159,6 +176,7 @@ def main():
     ap.add_argument("--port", type=int, default=8282)
     ap.add_argument("--log", help="append one line per request to this file (default: stdout)")
     ap.add_argument("--update-file", help="file offered as the update in the refusal")
+    ap.add_argument("--forward", help="URL that gets the POSTs for other hosts (the ProfitCard stand-in)")
     a = ap.parse_args()
     update_link = None
     if a.update_file:
@@ -169,6 +187,7 @@ def main():
     srv.daemon_threads = True
     srv.update_file = a.update_file
     srv.update_link = update_link
+    srv.forward = a.forward
     srv.log_lock = threading.Lock()
     srv.log_out = open(a.log, "a", encoding="utf-8") if a.log else sys.stdout
     srv.log_out.write("licence stand-in on http://%s:%d (update link: %s)\n" % (a.host, a.port, update_link))
