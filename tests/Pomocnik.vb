@@ -30,7 +30,7 @@ Friend Module Pomocnik
         Next
         Zamykaj = False : Dzialaj = False : NazwaProgramuMag = Nothing
         WartoscCzasuPonawianiaLicencji = 0 : LiczBladBazy = 0 : LiczBladProfitCard = 0
-        Widziane.Clear() : Obsluzone.Clear()
+        Widziane.Clear() : Obsluzone.Clear() : Reakcja = Nothing
     End Sub
 
     Private Sub WyczyscKlucz(ByVal Sciezka As String)
