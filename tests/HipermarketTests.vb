@@ -78,4 +78,60 @@ Public Class HipermarketTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OdmowaSerweraZatrzymujeWysylanieIZostawiaOstatnieId()
+        Wyczysc()
+        UtworzBaze("INSERT INTO ParagonyNaglowki VALUES (1, 101, 1, '2026-12-01', '10:20:30', 1234, '2000000000011')",
+                   "INSERT INTO ParagonyPozycje VALUES (1, 101, 1, '2026-12-01', 10, 2000, 500, 1000, 0)")
+        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard, "--refuse")
+            Konfiguruj(ProfitCard.Adres)
+            Dim Glowne As FormMain = Uruchom()
+            Try
+                Czekaj(Function() Glowne.LblStanOperacji.Text = "błąd wysyłania")
+                Assert.Equal("błąd wysyłania", Glowne.LblStanOperacji.Text)
+                Assert.Equal(600000, Glowne.TimerSprawdzenia.Interval)
+                Assert.Equal("1", OdczytParam("Transmisja Paragonów z kartami klienta", "Hipermarket: hipermarket_test", "Identyfikator błędnego paragonu dla drukarki 1", ""))
+                Assert.Equal("", OdczytParam("Transmisja Paragonów z kartami klienta", "Hipermarket: hipermarket_test", "Identyfikator ostatniego paragonu dla drukarki 1", ""))
+            Finally
+                Wywolaj(Glowne, "ZakonczIZamknij")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OknaHipermarketuIProfitCardTestujaBazeISerwer()
+        Wyczysc()
+        UtworzBaze("INSERT INTO ParagonyNaglowki VALUES (1, 101, 1, '2026-12-01', '10:20:30', 1234, '2000000000011')")
+        Odpowiadaj(Function(Okno) Komunikat(Okno, DialogResult.OK))
+        ' Opened while another program is chosen, the window still keeps the driver under Hipermarket.
+        NazwaProgramuMag = "KC-Firma"
+        Dim Hiper As New FormHipermarket
+        Hiper.Show()
+        Hiper.TextAdres.Text = "localhost" : Hiper.TextBaza.Text = "hipermarket_test"
+        Hiper.TextUser.Text = "sklep" : Hiper.TextPass.Text = "sklep"
+        Hiper.ComboWersjaMysqlOdbc.Text = "5.1"
+        Hiper.DateTimeDataPocz.Value = New Date(2026, 1, 1)
+        Hiper.ButTest.PerformClick()
+        Czekaj(Function() Widziane.Count > 0, 5)
+        Assert.Contains("Liczba towarów w bazie danych: 2", Widziane(0))
+        Assert.Contains("z kartą klienta po", Widziane(0))
+        Hiper.ButOK.PerformClick()
+        Assert.Equal("MySQL ODBC 5.1 Driver", OdczytParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu Hipermarket", ""))
+        Assert.Equal("hipermarket_test", OdczytParam("Konfiguracja połączenia z bazą danych", "Baza danych programu Hipermarket", ""))
+
+        NazwaProgramuMag = "Hipermarket"
+        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard, "--card 2000000000011")
+            Dim Okno As New FormProfitCard
+            Okno.Show()
+            Okno.ComboAdresSerwera.Items.Add(ProfitCard.Adres)
+            Okno.ComboAdresSerwera.Text = ProfitCard.Adres
+            Okno.TextIdPlacowki.Text = "7"
+            Okno.ButTest.PerformClick()
+            Czekaj(Function() Widziane.Count > 1, 5)
+            Assert.Contains("Test połączenia zakończony pomyślnie", Widziane(1))
+            Assert.DoesNotContain("komunikat", Widziane(1))
+            Okno.Close()
+        End Using
+    End Sub
+
 End Class
