@@ -37,4 +37,47 @@ Public Class StartTests
         Glowne.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub PrzyKilkuProgramachPytaDopokiNieZapamietaWyboru()
+        Wyczysc()
+        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Baza danych programu Hipermarket", "hipermarket_test")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Lokalizację bazy danych programu KC-Firma", "/tmp/kcfirma.mdb")
+        Odpowiadaj(Function(Okno)
+                       Dim Wybor As FormWybProgramu = TryCast(Okno, FormWybProgramu)
+                       If Wybor Is Nothing Then Return False
+                       Assert.False(Wybor.ButPCMarket.Enabled)
+                       Wybor.CheckNiePytaj.Checked = True
+                       Wybor.ButKCFirma.PerformClick()
+                       Return True
+                   End Function)
+        For Each Uruchomienie As Integer In {1, 2}
+            Dim Glowne As New FormMain
+            Glowne.Show()
+            Wywolaj(Glowne, "ZakonczIZamknij")
+            Assert.Equal("KC-Firma", NazwaProgramuMag)
+            NazwaProgramuMag = Nothing : Zamykaj = False
+        Next
+        Assert.Single(Widziane)
+    End Sub
+
+    <Fact>
+    Public Sub PierwszaTransmisjaCzekaUstawionyCzas()
+        Wyczysc()
+        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Baza danych programu Hipermarket", "hipermarket_test")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Opóźnij pierwszą transmisję", "True")
+        ZapiszParam("Konfiguracja połączenia z bazą danych", "Opóźnij pierwszą transmisję o", "120")
+        Dim Glowne As New FormMain
+        Glowne.Show()
+        Try
+            Czekaj(Function() Not Glowne.TimerStartu.Enabled, 5)
+            Assert.Equal("Oczekiwanie na pierwszą transmisję", Glowne.LblStanOperacji.Text)
+            Assert.Equal(120000, Glowne.TimerSprawdzenia.Interval)
+            Assert.True(Glowne.TimerSprawdzenia.Enabled)
+        Finally
+            Wywolaj(Glowne, "ZakonczIZamknij")
+        End Try
+    End Sub
+
 End Class
