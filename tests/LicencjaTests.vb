@@ -58,6 +58,26 @@ Public Class LicencjaTests
     End Sub
 
     <Fact>
+    Public Sub BezSerweraIBezKopiiLicencjiBladWstrzymujeNaGodzine()
+        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard), Smtp As Serwer = Serwer.Poczta(PortPoczty, Poczta)
+            Przygotuj(ProfitCard)
+            KonfigurujPoczte()
+            Dim Glowne As FormMain = HipermarketTests.Uruchom()
+            UstawPole(Glowne, "DataSprawdzLic", Date.MinValue)
+            Try
+                Czekaj(Function() Glowne.LblStanOperacji.Text = "błąd licencji")
+                Assert.Equal(60 * 60 * 1000, Glowne.TimerSprawdzenia.Interval)
+                Assert.StartsWith("Błąd sprawdzania licencji", Glowne.LicenseInfo)
+                Czekaj(Function() Serwer.Listy(Poczta).Any(Function(l) l.Contains("błąd podczas pobierania licencji")), 5)
+                Assert.Single(Serwer.Listy(Poczta).Where(Function(l) l.Contains("błąd podczas pobierania licencji")))
+            Finally
+                WebRequest.DefaultWebProxy = Nothing
+                Wywolaj(Glowne, "ZakonczIZamknij")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OdmowaZAktualizacjaPobieraJaDoFolderuUpdates()
         Dim Plik As String = "/tmp/mrt-update/MRTransferUpdate.msi"
         Directory.CreateDirectory("/tmp/mrt-update")
