@@ -171,11 +171,6 @@ Public Class FormPCMarket
 
         Try
 
-            If TextAdres.Text.Trim = "" Or TextBaza.Text.Trim = "" Then
-                MessageBox.Show("Proszę podać adres serwera i nazwę bazy danych programu " & NazwaProgramuMagKonf, "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Exit Function
-            End If
-
             LblProszeCzekac.Visible = True
             ' Lets the label paint before Open blocks the UI thread.
             Application.DoEvents()
@@ -255,14 +250,6 @@ Public Class FormPCMarket
         TimerStartu.Enabled = False
         Activate()
         BringToFront()
-    End Sub
-
-    ''' <summary>
-    ''' User and password are used only with the first authorization item.
-    ''' </summary>
-    Private Sub ComboAutoryzacja_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboAutoryzacja.SelectedIndexChanged
-        TextUser.Enabled = ComboAutoryzacja.Text = AutoryzacjaUzytkownik
-        TextPass.Enabled = TextUser.Enabled
     End Sub
 
 End Class
