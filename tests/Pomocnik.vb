@@ -65,6 +65,40 @@ Friend Module Pomocnik
         End While
     End Sub
 
+    ''' <summary>Runs the statements through ODBC (the stand-in drivers make a missing database file).</summary>
+    Friend Sub Wykonaj(ByVal Polaczenie As String, ParamArray Polecenia() As String)
+        Using Con As New Odbc.OdbcConnection(Polaczenie)
+            Con.Open()
+            For Each Sql As String In Polecenia
+                Using Cmd As New Odbc.OdbcCommand(Sql, Con) : Cmd.ExecuteNonQuery() : End Using
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>ProfitCard, the customer and the database settings: name, value pairs ("Group|Name" for a subgroup).</summary>
+    Friend Sub Ustaw(ByVal AdresProfitCard As String, ParamArray Ustawienia() As String)
+        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
+        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Adres serwera ProfitCard", AdresProfitCard)
+        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Identyfikator placówki", "7")
+        ZapiszParam("Dane klienta", "Nazwa firmy", "Sklep Testowy")
+        ZapiszParam("Dane klienta", "NIP", "1234563218")
+        For i As Integer = 0 To Ustawienia.Length - 2 Step 2
+            Dim Nazwa() As String = Ustawienia(i).Split("|"c)
+            If Nazwa.Length = 1 Then
+                ZapiszParam("Konfiguracja połączenia z bazą danych", Nazwa(0), Ustawienia(i + 1))
+            Else
+                ZapiszParam("Konfiguracja połączenia z bazą danych", Nazwa(0), Nazwa(1), Ustawienia(i + 1))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Starts the program as the tray start does and waits until its timer's first transfer has ended.</summary>
+    Friend Function UruchomIWyslij() As FormMain
+        Dim Glowne As FormMain = HipermarketTests.Uruchom()
+        Czekaj(Function() Glowne.LblStanOperacji.Text <> "inicjalizacja")
+        Return Glowne
+    End Function
+
     Friend Function Wywolaj(ByVal Obiekt As Object, ByVal Metoda As String, ParamArray Argumenty() As Object) As Object
         Return Obiekt.GetType.GetMethod(Metoda, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(Obiekt, Argumenty)
     End Function
