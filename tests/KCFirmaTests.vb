@@ -35,18 +35,19 @@ Public Class KCFirmaTests
         Return OdczytParam("Transmisja Paragonów z kartami klienta", Plik, "Identyfikator ostatniego paragonu", "")
     End Function
 
-    <Fact(Skip:="Unfinished: the Test MessageBox is not seen by Odpowiadaj in this run order (see the report)")>
+    <Fact>
     Public Sub OknoTestujeZapisujeWykluczoneGrupyAProgramWysylaWgNich()
         Wyczysc()
         UtworzBaze()
         Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard)
-            Ustaw(ProfitCard.Adres, "Data początkowa", "2026-01-01", "Opóźnij pierwszą transmisję", "False")
+            ' The program's own exclusion mode chosen earlier: the window opens with the group list.
+            ' (Switched while shown, Mono recreates the window and the next message box returns at once.)
+            Ustaw(ProfitCard.Adres, "Data początkowa", "2026-01-01", "Opóźnij pierwszą transmisję", "False",
+                  "Lokalizację bazy danych programu KC-Firma", Plik, "Wykluczenia towarów z systemu lojalnościowego", "wg CALVINEX-Transfer")
             Odpowiadaj(Function(o) Komunikat(o, DialogResult.OK))
             Dim Okno As New FormKCFirma
             Okno.Show()
-            Okno.TextBazaKCFirma.Text = Plik
-            Okno.RadioWykluczRabatKCFirma.Checked = False ' Mono's radio leaves its sibling checked until shown on screen
-            Okno.RadioWykluczDefinicjaMRTransfer.Checked = True
+            Assert.True(Okno.RadioWykluczDefinicjaMRTransfer.Checked)
             Assert.Equal({"Alkohole", "Opakowania", "Spożywcze"}, Okno.CheckedListaGrup.Items.Cast(Of Object).Select(Function(g) g.ToString).ToArray)
             Okno.CheckedListaGrup.SetItemChecked(2, True)
             Wywolaj(Okno, "ButTest_Click", Okno.ButTest, EventArgs.Empty)

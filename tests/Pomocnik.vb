@@ -43,7 +43,9 @@ Friend Module Pomocnik
     ''' <summary>Answers each window that opens with the given reaction (True: answered).</summary>
     Friend Sub Odpowiadaj(ByVal Co As Func(Of Form, Boolean))
         Reakcja = Co
-        If Zegar Is Nothing Then Zegar = New Timer With {.Interval = 150}
+        ' A new timer each time: the tests may run on different threads, and a timer ticks on its own.
+        If Zegar IsNot Nothing Then Zegar.Dispose()
+        Zegar = New Timer With {.Interval = 150}
         Zegar.Enabled = True
     End Sub
 
