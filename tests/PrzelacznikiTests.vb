@@ -4,6 +4,11 @@ Imports System.IO
 Public Class PrzelacznikiTests
 
     Private Shared Function Uruchom(ByVal Przelaczniki As String, Optional ByVal Proxy As String = "") As Process
+        ' Mono writes settings to disk a while after they are set; the program's process reads them from there.
+        Dim Baza As String = "SOFTWARE\\PELRIMEX\\" & NazwaApl
+        For Each Grupa As String In Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza).GetSubKeyNames
+            Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza & "\\" & Grupa).Flush()
+        Next
         Dim Program As String = Path.Combine(Serwer.Katalog, "src", "bin", "Debug", "net48", "MRTransferApplication.exe")
         Dim Start As New ProcessStartInfo("mono", """" & Program & """ " & Przelaczniki) With {.UseShellExecute = False}
         If Proxy <> "" Then
@@ -12,6 +17,13 @@ Public Class PrzelacznikiTests
         End If
         Return Process.Start(Start)
     End Function
+
+    ''' <summary>The program must end by itself in time; it is ended here otherwise, as a second one would hand over to it and end.</summary>
+    Private Shared Sub Zakoncz(ByVal Program As Process, ByVal Sekundy As Integer)
+        Dim Zakonczyl As Boolean = Program.WaitForExit(Sekundy * 1000)
+        If Not Zakonczyl Then Program.Kill()
+        Assert.True(Zakonczyl)
+    End Sub
 
     ''' <summary>Runs xdotool against this display; the output (window ids) or "".</summary>
     Private Shared Function XDo(ByVal Argumenty As String) As String
@@ -22,10 +34,11 @@ Public Class PrzelacznikiTests
         End Using
     End Function
 
-    Private Shared Function Okno(ByVal Tytul As String) As String
+    ''' <summary>The program's own window with this title (the tests' windows share the display).</summary>
+    Private Shared Function Okno(ByVal Program As Process, ByVal Tytul As String) As String
         Dim Id As String = ""
         Czekaj(Function()
-                   Id = XDo("search --onlyvisible --name """ & Tytul & """")
+                   Id = XDo("search --pid " & Program.Id & " --onlyvisible --name """ & Tytul & """")
                    Return Id <> ""
                End Function)
         Return Id.Split(CChar(vbLf))(0)
@@ -41,7 +54,7 @@ Public Class PrzelacznikiTests
             HipermarketTests.Konfiguruj(ProfitCard.Adres)
             ZapiszParam("Zabezpieczenia", "System operacyjny", "Stary Windows")
             Using Program As Process = Uruchom("/WYSLIJ /HIPERMARKET", "http://127.0.0.1:" & PortLicencji)
-                Assert.True(Program.WaitForExit(60000))
+                Zakoncz(Program, 60)
             End Using
             ' The one transfer reached the licence check with Hipermarket chosen, was refused, and the program ended.
             Assert.Contains("License=0", File.ReadAllText(Log))
@@ -56,14 +69,17 @@ Public Class PrzelacznikiTests
         Dim Logi As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "MRTransferApplication")
         If Directory.Exists(Logi) Then Directory.Delete(Logi, True)
         Using Program As Process = Uruchom("/KONF_PROFITCARD")
-            Okno("Dodatkowe zabezpieczenie")
+            Okno(Program, "Dodatkowe zabezpieczenie")
             XDo("type --delay 50 ""MR Transfer""")
             XDo("key Return")
-            ' No window manager here: the OK button is clicked where the window shows it.
-            XDo("mousemove --window " & Okno("serwerem ProfitCard") & " 446 233 click 1")
-            Assert.True(Program.WaitForExit(30000))
+            ' No window manager here: the outlet box and the OK button are clicked where the window shows them.
+            Dim Ustawienia As String = Okno(Program, "serwerem ProfitCard")
+            XDo("mousemove --window " & Ustawienia & " 384 115 click 1")
+            XDo("type 7")
+            XDo("mousemove --window " & Ustawienia & " 446 233 click 1")
+            Zakoncz(Program, 30)
         End Using
-        Assert.Contains("Zapis konfiguracji połączenia z serwerem ProfitCard", File.ReadAllText(Directory.GetFiles(Logi, "InfoLog_*", SearchOption.AllDirectories).Single))
+        Assert.Contains("Zapis konfiguracji połączenia z serwerem ProfitCard|https://api.profitcard.pl      - Serwis główny,  połączenie szyfrowane|7|", File.ReadAllText(Directory.GetFiles(Logi, "InfoLog_*", SearchOption.AllDirectories).Single))
     End Sub
 
 End Class

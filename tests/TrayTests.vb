@@ -131,7 +131,7 @@ Public Class TrayTests
     Public Sub KoniecPytaAZamkniecieWCzasieWysylaniaJestOdrzucone()
         Dim Glowne As FormMain = Tray()
         Dim Odpowiedzi As New Queue(Of DialogResult)({DialogResult.No, DialogResult.Yes})
-        Odpowiadaj(Function(Okno) Komunikat(Okno, Odpowiedzi.Dequeue))
+        Odpowiadaj(Function(Okno) Okno.GetType.Name.Contains("MessageBox") AndAlso Komunikat(Okno, Odpowiedzi.Dequeue))
         Dzialaj = True
         Glowne.Close()
         Assert.False(Glowne.IsDisposed)
