@@ -17,6 +17,7 @@ if ! mysqladmin ping >/dev/null 2>&1; then
 fi
 mysql -e "CREATE USER IF NOT EXISTS 'sklep'@'localhost' IDENTIFIED BY 'sklep'; GRANT ALL ON *.* TO 'sklep'@'localhost';"
 dotnet build stubs/dbf-sklep-zaldazo -o src/bin/Debug/net48 -v q -nologo
+dotnet build stubs/dbf-sklep-zaldazo -o "$(dotnet --list-sdks | sed -n "s/^$(dotnet --version) \[\(.*\)\]$/\1/p")/$(dotnet --version)/TestHostNetFramework" -v q -nologo  # Application.StartupPath in the tests
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   export DISPLAY=:77

@@ -116,6 +116,29 @@ Friend Module Pomocnik
         Return Glowne
     End Function
 
+    Private Const Polskie As String = "ąćĄĘęłĆŚŁśŹŻóÓńŃźż"
+    Private ReadOnly Mazovia() As Byte = {&H86, &H8D, &H8F, &H90, &H91, &H92, &H95, &H98, &H9C, &H9E, &HA0, &HA1, &HA2, &HA3, &HA4, &HA5, &HA6, &HA7}
+
+    ''' <summary>A dBase III table: fields "NAME TYPE LENGTH [DECIMALS]", rows of text (numbers as written); text in Mazovia (code page 620).</summary>
+    Friend Sub Dbf(ByVal Plik As String, ByVal Pola As String, ParamArray Wiersze()() As String)
+        Dim P()() As String = Pola.Split(","c).Select(Function(f) f.Split(" "c)).ToArray
+        Using W As New IO.BinaryWriter(IO.File.Create(Plik))
+            W.Write(New Byte() {3, 126, 12, 1}) : W.Write(Wiersze.Length) : W.Write(CShort(33 + 32 * P.Length)) : W.Write(CShort(1 + P.Sum(Function(f) CInt(f(2))))) : W.Write(New Byte(19) {})
+            For Each F As String() In P
+                W.Write(Text.Encoding.ASCII.GetBytes(F(0).PadRight(11, ChrW(0)) & F(1))) : W.Write(0) : W.Write(CByte(F(2))) : W.Write(CByte(If(F.Length > 3, F(3), "0"))) : W.Write(New Byte(13) {})
+            Next
+            W.Write(CByte(&HD))
+            For Each Wiersz As String() In Wiersze
+                W.Write(CByte(32))
+                For i As Integer = 0 To P.Length - 1
+                    Dim Tekst As String = If(P(i)(1) = "N", Wiersz(i).PadLeft(CInt(P(i)(2))), Wiersz(i).PadRight(CInt(P(i)(2))))
+                    W.Write(Tekst.Select(Function(z) If(Polskie.IndexOf(z) < 0, CByte(AscW(z)), Mazovia(Polskie.IndexOf(z)))).ToArray)
+                Next
+            Next
+            W.Write(CByte(&H1A))
+        End Using
+    End Sub
+
     Friend Function Wywolaj(ByVal Obiekt As Object, ByVal Metoda As String, ParamArray Argumenty() As Object) As Object
         Return Obiekt.GetType.GetMethod(Metoda, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(Obiekt, Argumenty)
     End Function
