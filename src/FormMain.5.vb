@@ -161,9 +161,9 @@ Partial Public Class FormMain
     Private Sub KopiujBaze(ByVal NazwaBazy As String)
         Dim StalaLokalizacja As String = OdczytParam("Konfiguracja połączenia z bazą danych", "Lokalizacja baz danych programu " & NazwaProgramuMag, "")
         Dim TemPath As String = Path.GetTempPath
-        Dim KatalogTempPath As String = TemPath & "CALVINEX Transfer" & Path.DirectorySeparatorChar
-        Dim CopyBaseTempPath As String = KatalogTempPath & "Kopia Baz" & Path.DirectorySeparatorChar
-        If Not File.Exists(StalaLokalizacja & Path.DirectorySeparatorChar & NazwaBazy & ".DBF") Then
+        Dim KatalogTempPath As String = TemPath & "CALVINEX Transfer\"
+        Dim CopyBaseTempPath As String = KatalogTempPath & "Kopia Baz\"
+        If Not File.Exists(StalaLokalizacja & "\" & NazwaBazy & ".DBF") Then
             Throw New Exception("Nie bazy danych " & NazwaBazy & ".DBF w katalogu: " & StalaLokalizacja)
         End If
         Try
@@ -175,9 +175,9 @@ Partial Public Class FormMain
         End Try
         ' The old copy is removed first so that the existence check below can only pass on a file
         ' made by this run.
-        If File.Exists(CopyBaseTempPath & Path.DirectorySeparatorChar & NazwaBazy & ".DBF") Then
+        If File.Exists(CopyBaseTempPath & "\" & NazwaBazy & ".DBF") Then
             Try
-                File.Delete(CopyBaseTempPath & Path.DirectorySeparatorChar & NazwaBazy & ".DBF")
+                File.Delete(CopyBaseTempPath & "\" & NazwaBazy & ".DBF")
             Catch ex As Exception
                 Throw New Exception("Nie można usunąć bazy tymczasowej " & NazwaBazy & ".DBF w katalogu: " & CopyBaseTempPath)
             End Try
@@ -185,10 +185,10 @@ Partial Public Class FormMain
         Try
             ' Shell waits hidden until the copier exits. Its exceptions are ignored because
             ' success is judged only by whether the file exists.
-            Shell(Path.Combine(Application.StartupPath, "dbf-sklep-zaldazo.exe") & " " & """" & StalaLokalizacja & "\""" & " " & """" & CopyBaseTempPath & "\""" & " " & """" & NazwaBazy & ".DBF""", AppWinStyle.Hide, True)
+            Shell(Application.StartupPath & "\" & "dbf-sklep-zaldazo.exe" & " " & """" & StalaLokalizacja & "\""" & " " & """" & CopyBaseTempPath & "\""" & " " & """" & NazwaBazy & ".DBF""", AppWinStyle.Hide, True)
         Catch ex As Exception
         End Try
-        If Not File.Exists(CopyBaseTempPath & Path.DirectorySeparatorChar & NazwaBazy & ".DBF") Then
+        If Not File.Exists(CopyBaseTempPath & "\" & NazwaBazy & ".DBF") Then
             Throw New Exception("Brak tymczasowej bazy danych " & NazwaBazy & ".DBF w katalogu: " & CopyBaseTempPath)
         End If
     End Sub

@@ -118,9 +118,9 @@ Public Class FormSklepZaldazo
                 Exit Function
             End If
             Dim KatalogZBazami As String
-            ' Ensures exactly one trailing separator, so "C:\Sklep\" becomes "C:\Sklep\" and not
+            ' Ensures exactly one trailing backslash, so "C:\Sklep\" becomes "C:\Sklep\" and not
             ' "C:\Sklep\\".
-            KatalogZBazami = TextKatalogBaz.Text.Trim & Path.DirectorySeparatorChar
+            KatalogZBazami = TextKatalogBaz.Text.Trim & "\"
             KatalogZBazami = KatalogZBazami.Replace("\\", "\")
 
             ' Must match the target folder in KopiujBaze, because ODBC reads these copies rather
@@ -220,11 +220,11 @@ Public Class FormSklepZaldazo
 
         Dim KatalogSklepBazy As String = TextKatalogBaz.Text.Trim
         Dim KatalogTemp As String = Path.GetTempPath
-        Dim Zmienna_temp As String = KatalogTemp & "CALVINEX Transfer" & Path.DirectorySeparatorChar
-        Dim KatalogDocelowy As String = Zmienna_temp & "Kopia Baz" & Path.DirectorySeparatorChar
+        Dim Zmienna_temp As String = KatalogTemp & "CALVINEX Transfer\"
+        Dim KatalogDocelowy As String = Zmienna_temp & "Kopia Baz\"
 
         ' The source table must exist before any temporary folders are created.
-        If System.IO.File.Exists(KatalogSklepBazy & Path.DirectorySeparatorChar & NazwaBazy & ".DBF") = False Then
+        If System.IO.File.Exists(KatalogSklepBazy & "\" & NazwaBazy & ".DBF") = False Then
             Throw New Exception("Nie bazy danych " & NazwaBazy & ".DBF w katalogu: " & KatalogSklepBazy)
         End If
         Try
@@ -237,9 +237,9 @@ Public Class FormSklepZaldazo
 
         ' The old copy is deleted first so that the check after the helper runs proves this run
         ' produced the file, not an earlier one.
-        If System.IO.File.Exists(KatalogDocelowy & Path.DirectorySeparatorChar & NazwaBazy & ".DBF") = True Then
+        If System.IO.File.Exists(KatalogDocelowy & "\" & NazwaBazy & ".DBF") = True Then
             Try
-                System.IO.File.Delete(KatalogDocelowy & Path.DirectorySeparatorChar & NazwaBazy & ".DBF")
+                System.IO.File.Delete(KatalogDocelowy & "\" & NazwaBazy & ".DBF")
             Catch ex As Exception
                 Throw New Exception("Nie można usunąć bazy tymczasowej " & NazwaBazy & ".DBF w katalogu: " & KatalogDocelowy)
             End Try
@@ -247,11 +247,11 @@ Public Class FormSklepZaldazo
         Try
             ' Runs the helper hidden and waits for it to exit. Its errors are ignored, so success
             ' is judged only by the copied file existing afterwards.
-            Shell(Path.Combine(Application.StartupPath, "dbf-sklep-zaldazo.exe") & " """ & KatalogSklepBazy & "\"" """ & KatalogDocelowy & "\"" """ & NazwaBazy & ".DBF""", AppWinStyle.Hide, True)
+            Shell(Application.StartupPath & "\dbf-sklep-zaldazo.exe """ & KatalogSklepBazy & "\"" """ & KatalogDocelowy & "\"" """ & NazwaBazy & ".DBF""", AppWinStyle.Hide, True)
         Catch ex As Exception
         End Try
 
-        If System.IO.File.Exists(KatalogDocelowy & Path.DirectorySeparatorChar & NazwaBazy & ".DBF") = False Then
+        If System.IO.File.Exists(KatalogDocelowy & "\" & NazwaBazy & ".DBF") = False Then
             Throw New Exception("Brak tymczasowej bazy danych " & NazwaBazy & ".DBF w katalogu: " & KatalogDocelowy)
         End If
 

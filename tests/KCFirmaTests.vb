@@ -5,11 +5,10 @@ Public Class KCFirmaTests
 
     Friend Shared ReadOnly Plik As String = "mrt-kcfirma-" & PortProfitCard & ".mdb"
 
-    ''' <summary>Plik is in the working folder: the program keys its last id by the path, and a rooted Unix path leaves the Mono registry tree.
+    ''' <summary>Plik is in the working folder: the program keys its last id by the path, and Wyczysc reaches only keys without "/".
     ''' Groups 1 food, 2 spirits (no discount in KC-Firma), 3 packaging; receipt 1 from till 01, cashier 03.</summary>
     Friend Shared Sub UtworzBaze(Optional ByVal ZMinutami As Boolean = True)
         File.Delete(Plik)
-        ' Set here: under Mono, Wyczysc does not reliably drop keys the program has written (see the report).
         ZapiszParam("Transmisja Paragonów z kartami klienta", Plik, "Identyfikator ostatniego paragonu", "0")
         UsunGrupeParam("Wykluczone grupy towarowe")
         Dim Minuta As String = If(ZMinutami, ", Minuta INTEGER", "")

@@ -3,13 +3,18 @@ Imports System.IO
 ''' <summary>Transfers from Sklep Zaldazo tables (.DBF copied by dbf-sklep-zaldazo.exe, read through the FoxPro driver) and its window.</summary>
 Public Class ZaldazoTests
 
-    ''' <summary>In the working folder: the program keys the last receipts per till by this text (see KCFirmaTests.Plik).</summary>
-    Private Shared ReadOnly Folder As String = "mrt-zaldazo-" & PortProfitCard
+    Private Shared ReadOnly Folder As String = "/tmp/mrt-zaldazo-" & PortProfitCard
 
-    ''' <summary>Named as the program asks: its own checks match the case (Mono 6 leaves MONO_IOMAP aside).
+    ''' <summary>Named as the program asks: its own checks match the case (MONO_IOMAP maps only the separators).
     ''' Till 01: receipt 000123 (already sent in the transfer test) and 000130; till 02: 000045, earlier than both.
     ''' Code 111 is a short code of butter (dairy); vodka is outside the loyalty system (GRUPA_15 "*").</summary>
     Private Shared Sub UtworzBazy(ByVal Sklep As Integer)
+        ' The path holds "/", so Wyczysc can't reach these keys the way the program opens them: cleared here.
+        For Each Co As String In {"Data", "Czas", "Numer"}
+            For Each Kasa As String In {"01", "02"}
+                UsunParam("Transmisja Paragonów z kartami klienta", Folder, Co & " ostatniego paragonu dla kasy " & Kasa)
+            Next
+        Next
         If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         Directory.CreateDirectory(Folder)
         Dim Tabela = Function(Nazwa As String) Path.Combine(Folder, Nazwa & ".DBF")
