@@ -84,6 +84,14 @@ Public Class ZaldazoTests
         Assert.True(Okno.IsDisposed)
         Assert.Equal({Folder, "2", "2026-12-02"}, {"Lokalizacja baz danych programu Sklep Zaldazo", "Numer sklepu", "Data początkowa"}.Select(
                      Function(n) OdczytParam("Konfiguracja połączenia z bazą danych", n, "")).ToArray)
+
+        ' The customer data window imports the company from the copied firma table.
+        NazwaProgramuMag = "Sklep Zaldazo"
+        Dim Dane As New FormDaneKlienta
+        Dane.Show()
+        Wywolaj(Dane, "LabelNip_DoubleClick", Dane.LabelNip, EventArgs.Empty)
+        Assert.Equal({"Firma", "1234563218", "Sklep 1"}, {Dane.TextNazwaFirmy.Text, Dane.TextNIP.Text, Dane.TextNazwaSklepu.Text})
+        Dane.Close()
     End Sub
 
     <Fact>
