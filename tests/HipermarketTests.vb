@@ -1,14 +1,10 @@
-Imports System.Data.Odbc
-
 ''' <summary>Transfers from a Hipermarket database on the MariaDB server (job 8) and its window (job 17).</summary>
 Public Class HipermarketTests
 
     Private Const Polaczenie As String = "Driver={MySQL ODBC 5.1 Driver};Server=localhost;User=sklep;Password=sklep;Option=3;"
 
     Friend Shared Sub UtworzBaze(ByVal ParamArray Dane() As String)
-        Using Con As New OdbcConnection(Polaczenie)
-            Con.Open()
-            For Each Sql As String In {"DROP DATABASE IF EXISTS hipermarket_test", "CREATE DATABASE hipermarket_test", "USE hipermarket_test",
+        Wykonaj(Polaczenie, {"DROP DATABASE IF EXISTS hipermarket_test", "CREATE DATABASE hipermarket_test", "USE hipermarket_test",
                 "CREATE TABLE ParagonyNaglowki (id INT, nrParFisk INT, nrFiskDruk INT, dataWystawienia DATE, czasWystawienia TIME, wartosc INT, idKli VARCHAR(20))",
                 "CREATE TABLE ParagonyPozycje (id INT, nrParFisk INT, nrFiskDruk INT, dataWystawienia DATE, plu INT, ilosc INT, cena INT, wartosc INT, kaucja INT)",
                 "CREATE TABLE Towarowy (plu INT, kodPask VARCHAR(20), nazwa VARCHAR(40), idKateg INT)",
@@ -18,27 +14,14 @@ Public Class HipermarketTests
                 "INSERT INTO Kategorie VALUES (3, 'Napoje'), (4, 'Kaucje')",
                 "INSERT INTO Towarowy VALUES (10, '5901234123457', 'Woda', 3), (11, '5900000000011', 'Sok', 3), (12, '12', 'Butelka', 4)",
                 "INSERT INTO Towary VALUES (10, 0), (11, 0), (12, 1)",
-                "INSERT INTO ListaTowarowRabatowych VALUES (11, 11, 0)"}.Concat(Dane)
-                Using Cmd As New OdbcCommand(Sql, Con)
-                    Cmd.ExecuteNonQuery()
-                End Using
-            Next
-        End Using
+                "INSERT INTO ListaTowarowRabatowych VALUES (11, 11, 0)"}.Concat(Dane).ToArray)
     End Sub
 
     Friend Shared Sub Konfiguruj(ByVal AdresProfitCard As String)
         Dim Szyfr As New Szyfrowanie
-        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
-        ZapiszParam("Konfiguracja połączenia z bazą danych", "Serwer bazy danych programu Hipermarket", "localhost")
-        ZapiszParam("Konfiguracja połączenia z bazą danych", "Baza danych programu Hipermarket", "hipermarket_test")
-        ZapiszParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu Hipermarket", "sklep")
-        ZapiszParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu Hipermarket", Szyfr.Encrypt("sklep"))
-        ZapiszParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu Hipermarket", "MySQL ODBC 5.1 Driver")
-        ZapiszParam("Konfiguracja połączenia z bazą danych", "Data początkowa", "2026-01-01")
-        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Adres serwera ProfitCard", AdresProfitCard)
-        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Identyfikator placówki", "7")
-        ZapiszParam("Dane klienta", "Nazwa firmy", "Sklep Testowy")
-        ZapiszParam("Dane klienta", "NIP", "1234563218")
+        Ustaw(AdresProfitCard, "Serwer bazy danych programu Hipermarket", "localhost", "Baza danych programu Hipermarket", "hipermarket_test",
+              "Użytkownik dostępu do bazy danych programu Hipermarket", "sklep", "Hasło dostępu do bazy danych programu Hipermarket", Szyfr.Encrypt("sklep"),
+              "Sterownik bazy danych programu Hipermarket", "MySQL ODBC 5.1 Driver", "Data początkowa", "2026-01-01")
     End Sub
 
     ''' <summary>Starts the program as the tray start does and lets its timer send.</summary>
