@@ -41,6 +41,9 @@ Public Class PrzelacznikiTests
                    Id = XDo("search --pid " & Program.Id & " --onlyvisible --name """ & Tytul & """")
                    Return Id <> ""
                End Function)
+        ' Raised over any window of the tests, whose windows share the display, once it has drawn its controls.
+        Threading.Thread.Sleep(1000)
+        XDo("windowraise " & Id.Split(CChar(vbLf))(0))
         Return Id.Split(CChar(vbLf))(0)
     End Function
 
