@@ -9,7 +9,7 @@ if [ -n "$need" ]; then
   apt-get update -q && DEBIAN_FRONTEND=noninteractive apt-get install -y -q $need
 fi
 for d in "MySQL ODBC 5.1 Driver" "MySQL ODBC 3.51 Driver"; do
-  printf '[%s]\nDriver=/usr/lib/x86_64-linux-gnu/odbc/libmaodbc.so\n' "$d" | odbcinst -i -d -r >/dev/null
+  printf '[%s]\nDriver=/usr/lib/%s/odbc/libmaodbc.so\n' "$d" "$(gcc -print-multiarch)" | odbcinst -i -d -r >/dev/null
 done
 bash stubs/odbc/install.sh
 if ! mysqladmin ping >/dev/null 2>&1; then

@@ -77,11 +77,16 @@ Public Class LicencjaTests
         End Using
     End Sub
 
+    ''' <summary>The file that the licence stand-in offers as the update (it does not start without it).</summary>
+    Private Shared Function PlikAktualizacji() As String
+        Directory.CreateDirectory("/tmp/mrt-update")
+        File.WriteAllText("/tmp/mrt-update/MRTransferUpdate.msi", "nowa wersja")
+        Return "/tmp/mrt-update/MRTransferUpdate.msi"
+    End Function
+
     <Fact>
     Public Sub OdmowaZAktualizacjaPobieraJaDoFolderuUpdates()
-        Dim Plik As String = "/tmp/mrt-update/MRTransferUpdate.msi"
-        Directory.CreateDirectory("/tmp/mrt-update")
-        File.WriteAllText(Plik, "nowa wersja")
+        Dim Plik As String = PlikAktualizacji()
         Dim Docelowy As String = Directory.GetParent(Application.LocalUserAppDataPath).FullName & "\Updates\MRTransferUpdate.exe"
         If File.Exists(Docelowy) Then File.Delete(Docelowy)
         Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard), Licencje As New Serwer("licence_server.py", PortLicencji, "--update-file " & Plik)
@@ -104,7 +109,7 @@ Public Class LicencjaTests
 
     <Fact>
     Public Sub BezAutomatycznychAktualizacjiPytaINiePobieraPoOdmowie()
-        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard), Licencje As New Serwer("licence_server.py", PortLicencji, "--update-file /tmp/mrt-update/MRTransferUpdate.msi")
+        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard), Licencje As New Serwer("licence_server.py", PortLicencji, "--update-file " & PlikAktualizacji())
             Przygotuj(ProfitCard)
             ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "False")
             Odpowiadaj(Function(Okno)

@@ -9,18 +9,20 @@ set -e
 HERE=$(cd "$(dirname "$0")" && pwd)
 LIBDIR=/usr/local/lib/standin-odbc
 SO=$LIBDIR/libstandinodbc.so
+ARCH=$(gcc -print-multiarch 2>/dev/null || dpkg-architecture -qDEB_HOST_MULTIARCH)
+REAL=/usr/lib/$ARCH/odbc/libsqlite3odbc.so
 
 need=""
 command -v gcc >/dev/null 2>&1 || need="$need gcc"
 [ -f /usr/include/sqlite3.h ] || need="$need libsqlite3-dev"
 [ -f /usr/include/sql.h ] && command -v odbcinst >/dev/null 2>&1 || need="$need unixodbc-dev unixodbc"
-[ -f /usr/lib/x86_64-linux-gnu/odbc/libsqlite3odbc.so ] || need="$need libsqliteodbc"
+[ -f "$REAL" ] || need="$need libsqliteodbc"
 if [ -n "$need" ]; then
     apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need
 fi
 
 mkdir -p "$LIBDIR"
-gcc -O2 -Wall -shared -fPIC -o "$SO.tmp" "$HERE/standin_odbc.c" -lsqlite3 -lodbcinst -ldl -lpthread
+gcc -O2 -Wall -shared -fPIC -DREAL_DRIVER="\"$REAL\"" -o "$SO.tmp" "$HERE/standin_odbc.c" -lsqlite3 -lodbcinst -ldl -lpthread
 mv -f "$SO.tmp" "$SO"
 
 register() {

@@ -13,7 +13,8 @@
  *   - adds the dialect functions as SQLite functions (MID, LEN, CHR, CHARINDEX,
  *     DATEPART, DATEADD, GETDATE, CPCONVERT, ...),
  *   - reports CAST(.. AS DATE/DATETIME) result columns as date/timestamp columns.
- * x86_64 only (the forwarding entry points are one-instruction jumps).
+ * The forwarding entry points are jumps in x86_64 or aarch64 assembly; install.sh gives the
+ * SQLite ODBC driver's path (REAL_DRIVER) for the machine's library folder.
  * Build and register: install.sh beside this file.
  */
 #define _GNU_SOURCE
@@ -33,7 +34,9 @@
 #include <unistd.h>
 #include <sys/stat.h>
 
-#define REAL_DRIVER "/usr/lib/x86_64-linux-gnu/odbc/libsqlite3odbc.so"
+#ifndef REAL_DRIVER
+#define REAL_DRIVER "libsqlite3odbc.so"
+#endif
 
 /* ---------------------------------------------------------------- forwarding */
 /* Every entry point not handled below jumps straight into the SQLite ODBC driver. */
@@ -52,7 +55,12 @@
  X(SQLSetEnvAttr) X(SQLSetParam) X(SQLSetPos) X(SQLSetScrollOptions) X(SQLSetStmtAttr) \
  X(SQLSetStmtOption) X(SQLSpecialColumns) X(SQLStatistics) X(SQLTablePrivileges) \
  X(SQLTables) X(SQLTransact)
-#define TRAMP(n) __asm__(".text\n.globl " #n "\n.type " #n ",@function\n" #n ":\n\tjmp *r_" #n "(%rip)\n"); \
+#if defined(__aarch64__)
+#define JUMP(n) "\tadrp x16, r_" #n "\n\tldr x16, [x16, :lo12:r_" #n "]\n\tbr x16\n"
+#else
+#define JUMP(n) "\tjmp *r_" #n "(%rip)\n"
+#endif
+#define TRAMP(n) __asm__(".text\n.globl " #n "\n.type " #n ",@function\n" #n ":\n" JUMP(n)); \
   __attribute__((visibility("hidden"))) void *r_##n;
 FWD(TRAMP)
 
