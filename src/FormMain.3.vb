@@ -1835,7 +1835,7 @@ Partial Public Class FormMain
 
                             IdGrupy = PROReceiptPozReaderEx.Item("IdGrupy")
                             RabatowanieAvlb = PROReceiptPozReaderEx.Item("Rabatowanie")
-                            If RabatowanieAvlb = True Then RabatowanieAvlb = 1
+                            RabatowanieAvlb = Math.Abs(CInt(RabatowanieAvlb))
 
                             If Wykluczajto Then
                                 RabatowanieAvlb = 1

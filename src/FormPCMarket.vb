@@ -129,7 +129,6 @@ Public Class FormPCMarket
 
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Identyfikator grupy asortymentowej", CheckDodatkoweIdGrupy.Checked)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Nazwa grupy asortymentowej", CheckDodatkoweNazwaGrupy.Checked)
-            ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Kod grupy asortymentowej", CheckDodatkoweKodGrupy.Checked)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Nazwa towaru", CheckDodatkoweNazwaTowaru.Checked)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Typ (Towar/Usługa/Opakowanie)", CheckDodatkoweTypTowaru.Checked)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Czy podlega rabatowaniu/naliczaniu punktów", CheckDodatkowePodlagaNaliczaniu.Checked)
@@ -138,12 +137,13 @@ Public Class FormPCMarket
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Opóźnij pierwszą transmisję o", NumericOpoznijTrans.Value)
 
             ' The log line has these fields separated by "|": server, database, driver,
-            ' authorization, start date, four 1/0 packaging flags, six 1/0 extra-field flags, two
+            ' authorization, start date, four 1/0 packaging flags, five 1/0 extra-field flags (the
+            ' group code is neither saved nor logged: no PC-Market item query selects it), two
             ' 1/0 flags for PC-POS stations and fiscal tills, the device ids, the prefix filter
             ' flag and the prefix. The user and the password are not logged.
             InfoLog("Zapis konfiguracji połączenia z bazą danych programu " & NazwaProgramuMagKonf & "|" & TextAdres.Text.Trim & "|" & TextBaza.Text.Trim & "|" & ComboSterownik.Text & "|" & ComboAutoryzacja.Text & "|" & DateTimeDataPocz.Value.ToString("yyyy-MM-dd") & "|" _
                     & IIf(CheckPominWydanieFull.Checked, "1", "0") & IIf(CheckPominZwrotFull.Checked, "1", "0") & IIf(CheckPominWydaniePromo.Checked, "1", "0") & IIf(CheckPominZwrotPromo.Checked, "1", "0") & "|" _
-                    & IIf(CheckDodatkoweIdGrupy.Checked, "1", "0") & IIf(CheckDodatkoweNazwaGrupy.Checked, "1", "0") & IIf(CheckDodatkoweKodGrupy.Checked, "1", "0") & IIf(CheckDodatkoweNazwaTowaru.Checked, "1", "0") & IIf(CheckDodatkoweTypTowaru.Checked, "1", "0") & IIf(CheckDodatkowePodlagaNaliczaniu.Checked, "1", "0") & "|" _
+                    & IIf(CheckDodatkoweIdGrupy.Checked, "1", "0") & IIf(CheckDodatkoweNazwaGrupy.Checked, "1", "0") & IIf(CheckDodatkoweNazwaTowaru.Checked, "1", "0") & IIf(CheckDodatkoweTypTowaru.Checked, "1", "0") & IIf(CheckDodatkowePodlagaNaliczaniu.Checked, "1", "0") & "|" _
                     & IIf(CheckStanowiskaPCPOS.Checked, "1", "0") & IIf(CheckKasyFiskalne.Checked, "1", "0") & "|" & TextIdUrzadzen.Text & "|" & IIf(CheckFiltrujKarty.Checked, "1", "0") & "|" & TextPrefiksKarty.Text)
 
             ' Errors from the main window are ignored, so the dialog still closes once the

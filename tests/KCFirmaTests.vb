@@ -75,16 +75,18 @@ Public Class KCFirmaTests
         UtworzBaze()
         Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard)
             Ustaw(ProfitCard.Adres, "Lokalizację bazy danych programu KC-Firma", Plik, "Data początkowa", "2026-01-01",
-                  "Numery kas fiskalnych uwzględnione w eksporcie w programie KC-Firma", "1", "Filtruj karty wg prefiksu", "True", "Prefiks karty klienta", "200", "Wykluczenia towarów z systemu lojalnościowego", "wg KC-Firma")
+                  "Numery kas fiskalnych uwzględnione w eksporcie w programie KC-Firma", "1", "Filtruj karty wg prefiksu", "True", "Prefiks karty klienta", "200", "Wykluczenia towarów z systemu lojalnościowego", "wg KC-Firma",
+                  "Przesyłanie informacji dodatkowych|Czy podlega rabatowaniu/naliczaniu punktów", "True")
             Dim Glowne As FormMain = UruchomIWyslij()
             Try
                 Dim Wyslane As String = ProfitCard.Pobierz("/transactions")
                 Assert.Equal("6", Ostatni())
                 Assert.Equal(2, Split(Wyslane, """utn""").Length - 1)
                 ' Receipt 1: till and cashier from its number, minutes, the code from the remarks of a short code,
-                ' the spirits (no discount in KC-Firma) out of the discounted value.
+                ' the spirits (no discount in KC-Firma) out of the discounted value and sent with discount_avlb 0.
                 For Each Tekst As String In {"""receipt"": ""PA 1/26#0103""", """cash_register_number"": ""01""", """cashiers_number"": ""03""",
-                                              """date"": ""2026-12-01 10:20:00""", """code"": ""2345678""", """value"": ""10.50000""", """value_full"": ""22.50000""", """receipt"": ""PA 5/26#0101"""}
+                                              """date"": ""2026-12-01 10:20:00""", """code"": ""2345678""", """value"": ""10.50000""", """value_full"": ""22.50000""", """receipt"": ""PA 5/26#0101""",
+                                              """discount_avlb"": ""1""", """discount_avlb"": ""0"""}
                     Assert.Contains(Tekst, Wyslane)
                 Next
 

@@ -57,6 +57,17 @@ Public Class PCMarketTests
         Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard)
             Konfiguruj(ProfitCard.Adres, "True", "True")
             Wykonaj(Polaczenie, "DELETE FROM Paragon WHERE ParId = 101")
+            ' Every box of the item data ticked and saved in the window; the group code, which no item query selects, is not stored.
+            OknoGlowne = Nothing
+            Dim Okno As New FormPCMarket
+            Okno.Show()
+            For Each Pole As CheckBox In Okno.GroupInfDod.Controls.OfType(Of CheckBox)
+                Pole.Checked = True
+            Next
+            Okno.CheckOpoznijTrans.Checked = False
+            Okno.ButOK.PerformClick()
+            Assert.True(Okno.IsDisposed)
+            Assert.Equal("", OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Kod grupy asortymentowej", ""))
             Dim Glowne As FormMain = UruchomIWyslij()
             Try
                 Dim Wyslane As String = ProfitCard.Pobierz("/transactions")
@@ -66,7 +77,7 @@ Public Class PCMarketTests
                 ' 11 is on another till; 12 takes its number and time from the millisecond date; the till receipt its cashier from the text.
                 For Each Tekst As String In {"""utn"": ""P10_20261201""", """cash_register_number"": ""2""", """cashiers_number"": ""5""", """value"": ""10.00000""",
                                         """value"": ""12.30""", """discount_avlb"": ""0""", """receipt"": ""PA/12""", """date"": ""2026-12-02 07:30:15""",
-                                        """utn"": ""K100_20261202""", """cashiers_number"": ""12"""}
+                                        """utn"": ""K100_20261202""", """cashiers_number"": ""12""", """group_name"": ""Pieczywo"""}
                     Assert.Contains(Tekst, Wyslane)
                 Next
                 Assert.DoesNotContain("P11_", Wyslane)
