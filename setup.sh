@@ -1,7 +1,7 @@
 # Sourced by test.sh and run.sh: Debian packages, the ODBC drivers (MariaDB under the MySQL driver
-# names, the stand-in in stubs/odbc), MariaDB started, the stand-in copier built, and a display.
+# names, the stand-in in stubs/odbc), MariaDB started, the stand-in copier built, and a display with a tray host.
 need=""
-for p in mono-complete xvfb xdotool unixodbc unixodbc-dev odbc-mariadb mariadb-server python3-aiosmtpd \
+for p in mono-complete xvfb xdotool x11-utils trayer unixodbc unixodbc-dev odbc-mariadb mariadb-server python3-aiosmtpd \
          gcc libsqlite3-dev libsqliteodbc; do
   dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
 done
@@ -21,6 +21,8 @@ dotnet build stubs/dbf-sklep-zaldazo -o "$(dotnet --list-sdks | sed -n "s/^$(dot
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   export DISPLAY=:77
+  sleep 1
+  trayer --edge top --align right --widthtype pixel --width 200 --height 24 >/dev/null 2>&1 &  # the tray host a desktop has
   sleep 1
 fi
 export MONO_IOMAP=all

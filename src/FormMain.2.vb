@@ -2,6 +2,9 @@ Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
     Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Load comes once per window, as on Windows, even where the window is made anew (Mono does
+        ' that when ShowInTaskbar changes).
+        If OknoGlowne Is Me Then Exit Sub
         OknoGlowne = Me
         Me.Icon = My.Resources.Icon
         IkonaTray.Icon = My.Resources.IconTray
@@ -152,6 +155,8 @@ Partial Public Class FormMain
             End If
             ZakonczIZamknij()
         ElseIf TablicaParam.Length = 1 AndAlso (TablicaParam(0).ToUpper = "/KONF_PROFITCARD" Or TablicaParam(0).ToUpper = "/KONF-PROFITCARD" Or TablicaParam(0).ToUpper = "/KONFPROFITCARD" Or TablicaParam(0).ToUpper = "/PROFITCARD") Then
+            ' The connection test reads a card number from the warehouse program's database.
+            SprawdzProgram()
             If HasloKonf = "" Then
                 Dim NoweOkno As New FormProfitCard
                 NoweOkno.ShowDialog()
@@ -185,6 +190,8 @@ Partial Public Class FormMain
                 End If
             End If
         ElseIf TablicaParam.Length = 1 AndAlso (TablicaParam(0).ToUpper = "/DANE_FIRMY" Or TablicaParam(0).ToUpper = "/DANE-FIRMY" Or TablicaParam(0).ToUpper = "/DANEFIRMY") Then
+            ' The customer data import reads the warehouse program's database.
+            SprawdzProgram()
             If HasloKonf = "" Then
                 Dim NoweOkno As New FormDaneKlienta
                 NoweOkno.ShowDialog()

@@ -72,12 +72,16 @@ Partial Public Class FormMain
         TimerSprawdzenia.Enabled = False
         TimerUkryj.Enabled = False
         IkonaTray.Icon = Nothing
+        ' Hidden here, on the UI thread: a tray icon left to the finalizer takes the tray host's
+        ' connection down with it, or waits on it for ever, and the program never ends.
+        IkonaTray.Visible = False
         ' This pumps messages for about 50 × 24 ms ≈ 1.2 s before closing, so the tray icon
         ' removal and pending events are processed while the form still exists.
         For i As Int32 = 0 To 49
             Application.DoEvents()
             Thread.Sleep(24)
         Next
+        IkonaTray.Dispose()
         Me.Close()
     End Sub
 

@@ -40,7 +40,7 @@ Public Class PCMarketTests
         Return OdczytParam("Transmisja Paragonów z kartami klienta", "PC-Market: " & Baza, Nazwa, "")
     End Function
 
-    Private Shared Sub Konfiguruj(ByVal Adres As String, ByVal Stanowiska As String, ByVal Kasy As String)
+    Friend Shared Sub Konfiguruj(ByVal Adres As String, ByVal Stanowiska As String, ByVal Kasy As String)
         Dim Szyfr As New Szyfrowanie
         Ustaw(Adres, "Serwer bazy danych programu PC-Market", "sklep", "Baza danych programu PC-Market", Baza, "Sterownik bazy danych programu PC-Market", "SQL Server",
               "Autoryzacja w programie PC-Market", "Użytkownik i hasło", "Użytkownik dostępu do bazy danych programu PC-Market", "sa",

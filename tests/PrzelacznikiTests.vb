@@ -1,9 +1,21 @@
 Imports System.IO
 
-''' <summary>The program started as its own process with the switches of FormMain_Load (jobs 12, 16, 21).</summary>
+''' <summary>The program started as its own process with the switches of FormMain_Load (jobs 12, 16, 21, 23, 25) or in the tray (job 6),
+''' with a tray host on the display (setup.sh).</summary>
 Public Class PrzelacznikiTests
+    Implements IDisposable
 
-    Private Shared Function Uruchom(ByVal Przelaczniki As String, Optional ByVal Proxy As String = "") As Process
+    Private Zaczety As Integer
+
+    ''' <summary>A program left running by a failed test is ended: a second one would hand over to it and end.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            If Zaczety > 0 Then Process.GetProcessById(Zaczety).Kill()
+        Catch ex As ArgumentException
+        End Try
+    End Sub
+
+    Private Function Uruchom(ByVal Przelaczniki As String, Optional ByVal Proxy As String = "") As Process
         ' Mono writes settings to disk a while after they are set; the program's process reads them from there.
         Dim Baza As String = "SOFTWARE\\PELRIMEX\\" & NazwaApl
         For Each Grupa As String In Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza).GetSubKeyNames
@@ -15,19 +27,18 @@ Public Class PrzelacznikiTests
             Start.EnvironmentVariables("http_proxy") = Proxy
             Start.EnvironmentVariables("no_proxy") = "127.0.0.1,localhost"
         End If
-        Return Process.Start(Start)
+        Uruchom = Process.Start(Start)
+        Zaczety = Uruchom.Id
     End Function
 
-    ''' <summary>The program must end by itself in time; it is ended here otherwise, as a second one would hand over to it and end.</summary>
+    ''' <summary>The program must end by itself in time.</summary>
     Private Shared Sub Zakoncz(ByVal Program As Process, ByVal Sekundy As Integer)
-        Dim Zakonczyl As Boolean = Program.WaitForExit(Sekundy * 1000)
-        If Not Zakonczyl Then Program.Kill()
-        Assert.True(Zakonczyl)
+        Assert.True(Program.WaitForExit(Sekundy * 1000))
     End Sub
 
-    ''' <summary>Runs xdotool against this display; the output (window ids) or "".</summary>
-    Private Shared Function XDo(ByVal Argumenty As String) As String
-        Using Narzedzie As Process = Process.Start(New ProcessStartInfo("xdotool", Argumenty) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+    ''' <summary>Runs xdotool (or xwininfo) against this display; the output (window ids, the window tree) or "".</summary>
+    Private Shared Function XDo(ByVal Argumenty As String, Optional ByVal Polecenie As String = "xdotool") As String
+        Using Narzedzie As Process = Process.Start(New ProcessStartInfo(Polecenie, Argumenty) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim Wynik As String = Narzedzie.StandardOutput.ReadToEnd
             Narzedzie.WaitForExit()
             Return Wynik.Trim
@@ -41,9 +52,10 @@ Public Class PrzelacznikiTests
                    Id = XDo("search --pid " & Program.Id & " --onlyvisible --name """ & Tytul & """")
                    Return Id <> ""
                End Function)
-        ' Raised over any window of the tests, whose windows share the display, once it has drawn its controls.
+        ' Raised over any window of the tests, whose windows share the display, and given the keyboard once it has drawn its controls.
         Threading.Thread.Sleep(1000)
         XDo("windowraise " & Id.Split(CChar(vbLf))(0))
+        XDo("windowfocus " & Id.Split(CChar(vbLf))(0))
         Return Id.Split(CChar(vbLf))(0)
     End Function
 
@@ -65,24 +77,101 @@ Public Class PrzelacznikiTests
         End Using
     End Sub
 
+    ''' <summary>Clicks the control of the window that shows this text (each control is an X window named by its text).</summary>
+    Private Shared Sub Kliknij(ByVal Okno As String, ByVal Napis As String, Optional ByVal Przycisk As Integer = 1)
+        Dim Wiersz As String = XDo("-tree -id " & Okno, "xwininfo").Split(CChar(vbLf)).First(Function(w) w.Contains("""" & Napis & """:"))
+        XDo("mousemove --window " & Wiersz.Trim.Split(" "c)(0) & " 5 5 click " & Przycisk)
+    End Sub
+
+    ''' <summary>A value of the program's settings as Mono's registry has it on disk.</summary>
+    Private Shared Function NaDysku(ByVal Grupa As String, ByVal Nazwa As String) As String
+        Dim Plik As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "registry", "CurrentUser", "software", "pelrimex", NazwaApl.ToLower, Grupa.ToLower, "values.xml")
+        If Not File.Exists(Plik) Then Return ""
+        Return If(Xml.Linq.XDocument.Load(Plik).Root.Elements("value").Where(Function(w) w.Attribute("name").Value = Nazwa).Select(Function(w) w.Value).FirstOrDefault, "")
+    End Function
+
     <Fact>
-    Public Sub KonfiguracjaProfitCardPoHasleZapisujeIKonczy()
+    Public Sub KonfiguracjaProfitCardTestujeZBazyProgramuZapisujeIKonczy()
+        Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard)
+            Wyczysc()
+            HipermarketTests.UtworzBaze("INSERT INTO ParagonyNaglowki VALUES (1, 101, 1, '2026-12-01', '10:20:30', 1234, '2000000000011')")
+            HipermarketTests.Konfiguruj(ProfitCard.Adres)
+            Using Program As Process = Uruchom("/KONF_PROFITCARD")
+                Okno(Program, "Dodatkowe zabezpieczenie")
+                XDo("type --delay 50 ""MR Transfer""")
+                XDo("key Return")
+                ' The Test reads a card from the warehouse program that the switch found (Hipermarket) and asks the server.
+                Dim Ustawienia As String = Okno(Program, "serwerem ProfitCard")
+                Kliknij(Ustawienia, "Test")
+                Kliknij(Okno(Program, "Informacja"), "OK")
+                Assert.Contains("""card_nr"": ""2000000000011""", ProfitCard.Pobierz("/requests"))
+                Kliknij(Ustawienia, "OK")
+                Zakoncz(Program, 5)
+            End Using
+            Assert.Equal(ProfitCard.Adres, NaDysku("Konfiguracja połączenia z serwerem ProfitCard", "Adres serwera ProfitCard"))
+            Assert.Equal("90", NaDysku("Konfiguracja połączenia z serwerem ProfitCard", "Okres sprawdzania dostępności nowych paragonów do wysłania"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DaneFirmyPobieraDaneZBazyProgramuIZapisuje()
         Wyczysc()
-        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
-        Dim Logi As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "MRTransferApplication")
-        If Directory.Exists(Logi) Then Directory.Delete(Logi, True)
-        Using Program As Process = Uruchom("/KONF_PROFITCARD")
+        PCMarketTests.UtworzBaze()
+        PCMarketTests.Konfiguruj("http://127.0.0.1:" & PortProfitCard, "True", "True")
+        ZapiszParam("Dane klienta", "Nazwa firmy", "") : ZapiszParam("Dane klienta", "NIP", "")
+        Using Program As Process = Uruchom("/DANE_FIRMY")
             Okno(Program, "Dodatkowe zabezpieczenie")
             XDo("type --delay 50 ""MR Transfer""")
             XDo("key Return")
-            ' No window manager here: the outlet box and the OK button are clicked where the window shows them.
-            Dim Ustawienia As String = Okno(Program, "serwerem ProfitCard")
-            XDo("mousemove --window " & Ustawienia & " 384 115 click 1")
-            XDo("type 7")
-            XDo("mousemove --window " & Ustawienia & " 446 233 click 1")
-            Zakoncz(Program, 30)
+            ' The switch found PC-Market, so the window offers the import from its database.
+            Kliknij(Okno(Program, "Brak danych klienta"), "Yes")
+            Kliknij(Okno(Program, "Dane klienta"), "OK")
+            Zakoncz(Program, 5)
         End Using
-        Assert.Contains("Zapis konfiguracji połączenia z serwerem ProfitCard|https://api.profitcard.pl      - Serwis główny,  połączenie szyfrowane|7|", File.ReadAllText(Directory.GetFiles(Logi, "InfoLog_*", SearchOption.AllDirectories).Single))
+        Assert.Equal("5260001246", NaDysku("Dane klienta", "NIP"))
+        Assert.Equal("221234567", NaDysku("Dane klienta", "telefon do sklepu"))
+    End Sub
+
+    <Fact>
+    Public Sub WyborProgramuZapisujeIKonczy()
+        Wyczysc()
+        ZapiszParam("Updates", "Automatycznie pobieraj aktualizacje krytyczne", "True")
+        Using Program As Process = Uruchom("/PROGRAM_MAG")
+            Kliknij(Okno(Program, "programu magazynowego"), "KC-Firma")
+            Zakoncz(Program, 5)
+        End Using
+        Assert.Equal("KC-Firma", NaDysku("Konfiguracja ogólna", "Program magazynowy"))
+    End Sub
+
+    <Fact>
+    Public Sub KoniecZMenuIkonyKonczyProgram()
+        Wyczysc()
+        Ustaw("http://127.0.0.1:" & PortProfitCard, "Lokalizację bazy danych programu KC-Firma", "/tmp/mrt-brak.mdb", "Opóźnij pierwszą transmisję", "True")
+        Dim Panel As String = XDo("search --classname panel").Split(CChar(vbLf))(0)
+        Dim Ikony As Func(Of String()) = Function() XDo("-children -id " & Panel, "xwininfo").Split(CChar(vbLf)).Where(Function(w) w.Trim.StartsWith("0x") AndAlso Not w.Contains(" 1x1+")).Select(Function(w) w.Trim.Split(" "c)(0)).ToArray
+        Dim Stare() As String = Ikony()
+        Using Program As Process = Uruchom("")
+            ' The program's icon: the window that docks in the tray host's panel.
+            Dim Ikona As String = Nothing
+            Czekaj(Function()
+                       Ikona = Ikony().Except(Stare).FirstOrDefault
+                       Return Ikona IsNot Nothing
+                   End Function)
+            Threading.Thread.Sleep(1000)
+            ' The menu, the top-level window without a name that the right click shows: its last item, "Zakończ działanie programu", then Yes.
+            Dim Bez() As String = XDo("search --onlyvisible --maxdepth 1 --name ""^$""").Split(CChar(vbLf))
+            XDo("mousemove --window " & Ikona & " 10 10 click 3")
+            Dim Menu As String = Nothing
+            Czekaj(Function()
+                       Menu = XDo("search --onlyvisible --maxdepth 1 --name ""^$""").Split(CChar(vbLf)).Except(Bez).FirstOrDefault
+                       Return Menu IsNot Nothing
+                   End Function)
+            Threading.Thread.Sleep(500)
+            Dim Wysokosc As Integer = CInt(XDo("-id " & Menu, "xwininfo").Split(CChar(vbLf)).First(Function(w) w.Contains("Height:")).Split(":"c)(1))
+            XDo("mousemove --window " & Menu & " 150 " & (Wysokosc - 13) & " click 1")
+            Kliknij(Okno(Program, "Uwaga"), "Yes")
+            Zakoncz(Program, 5)
+        End Using
     End Sub
 
 End Class

@@ -17,9 +17,14 @@ Public Class TrayTests
         Try
             Wywolaj(Glowne, "IkonaTray_MouseClick", Glowne.IkonaTray, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             Assert.True(Glowne.TimerPokaz.Enabled)
-            Wywolaj(Glowne, "MenuPokazStan_Click", Glowne.MenuPokazStan, EventArgs.Empty)
+            Czekaj(Function() Glowne.Opacity > 0)
+            ' A double-click pins it: on screen with its close picture, and no fading while the messages go on.
+            Wywolaj(Glowne, "IkonaTray_MouseDoubleClick", Glowne.IkonaTray, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0))
+            Czekaj(Function() False, 7)
             Assert.Equal(1.0, Glowne.Opacity)
             Assert.True(Glowne.ShowInTaskbar)
+            Assert.True(Glowne.PictureZamknij.Visible)
+            Assert.True(Glowne.Left < Screen.PrimaryScreen.WorkingArea.Width)
             Assert.Equal("Ukryj stan operacji", Glowne.MenuPokazStan.Text)
             Wywolaj(Glowne, "PictureZamknij_Click", Glowne.PictureZamknij, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             Assert.Equal(0.0, Glowne.Opacity)
