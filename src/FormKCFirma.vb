@@ -446,11 +446,15 @@ Public Class FormKCFirma
     ''' the list is shown.
     ''' </summary>
     Private Sub RadioWyklucz_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioWykluczDefinicjaMRTransfer.CheckedChanged, RadioWykluczRabatKCFirma.CheckedChanged
+        ' The group list is hidden while the form is narrow, so that it is never laid out to a
+        ' negative width.
         If RadioWykluczRabatKCFirma.Checked Then
+            GroupGrupy.Visible = False
             Me.Width = MinimumSize.Width
             Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
         Else
             Me.Width = MinimumSize.Width * 2
+            GroupGrupy.Visible = True
             Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
             ' This reconnects to the database every time the CALVINEX-Transfer mode is selected,
             ' including during Load.

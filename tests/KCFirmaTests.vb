@@ -39,14 +39,20 @@ Public Class KCFirmaTests
         Wyczysc()
         UtworzBaze()
         Using ProfitCard As New Serwer("profitcard_server.py", PortProfitCard)
-            ' The program's own exclusion mode chosen earlier: the window opens with the group list.
-            ' (Switched while shown, Mono recreates the window and the next message box returns at once.)
-            Ustaw(ProfitCard.Adres, "Data początkowa", "2026-01-01", "Opóźnij pierwszą transmisję", "False",
-                  "Lokalizację bazy danych programu KC-Firma", Plik, "Wykluczenia towarów z systemu lojalnościowego", "wg CALVINEX-Transfer")
+            ' A first setup: the window opens in KC-Firma's exclusion mode, narrow, without the group list;
+            ' the program's own mode widens it and lists the groups.
+            Ustaw(ProfitCard.Adres, "Data początkowa", "2026-01-01", "Opóźnij pierwszą transmisję", "False", "Lokalizację bazy danych programu KC-Firma", Plik)
             Odpowiadaj(Function(o) Komunikat(o, DialogResult.OK))
             Dim Okno As New FormKCFirma
             Okno.Show()
-            Assert.True(Okno.RadioWykluczDefinicjaMRTransfer.Checked)
+            Czekaj(Function() False, 1)
+            Assert.True(Okno.RadioWykluczRabatKCFirma.Checked)
+            Assert.Equal(Okno.MinimumSize.Width, Okno.Width)
+            Assert.False(Okno.GroupGrupy.Visible)
+            Okno.RadioWykluczDefinicjaMRTransfer.PerformClick()
+            Czekaj(Function() False, 1)
+            Assert.True(Okno.Width > Okno.MinimumSize.Width * 1.9)
+            Assert.True(Okno.GroupGrupy.Visible)
             Assert.Equal({"Alkohole", "Opakowania", "Spożywcze"}, Okno.CheckedListaGrup.Items.Cast(Of Object).Select(Function(g) g.ToString).ToArray)
             Okno.CheckedListaGrup.SetItemChecked(2, True)
             Wywolaj(Okno, "ButTest_Click", Okno.ButTest, EventArgs.Empty)
