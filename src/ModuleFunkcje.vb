@@ -152,6 +152,9 @@ Module ModuleFunkcje
                 Return CStr(StaryParamKey.GetValue(NazwaParam, WartoscDomyslna))
             End If
             sTmp = CStr(ParamKey.GetValue(NazwaParam, WartoscDomyslna))
+            ' Closed after reading: under Mono a key left open keeps its folder's handler, and a group
+            ' deleted and written again afterwards (UsunGrupeParam, ZapiszParam) is lost with it.
+            ParamKey.Close()
             Return sTmp
         Catch bladOdczytuParam As Exception
             Throw bladOdczytuParam
@@ -173,6 +176,9 @@ Module ModuleFunkcje
                 Return CStr(StaryParamKey.GetValue(NazwaParam, WartoscDomyslna))
             End If
             sTmp = CStr(ParamKey.GetValue(NazwaParam, WartoscDomyslna))
+            ' Closed after reading: under Mono a key left open keeps its folder's handler, and a group
+            ' deleted and written again afterwards (UsunGrupeParam, ZapiszParam) is lost with it.
+            ParamKey.Close()
             Return sTmp
         Catch bladOdczytuParam As Exception
             Throw bladOdczytuParam

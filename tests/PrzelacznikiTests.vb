@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>The program started as its own process with the switches of FormMain_Load (jobs 12, 16, 21, 23, 25) or in the tray (job 6),
+''' <summary>The program started as its own process with the switches of FormMain_Load (jobs 12, 16, 18, 21, 23, 25) or in the tray (job 6),
 ''' with a tray host on the display (setup.sh).</summary>
 Public Class PrzelacznikiTests
     Implements IDisposable
@@ -31,9 +31,10 @@ Public Class PrzelacznikiTests
         Zaczety = Uruchom.Id
     End Function
 
-    ''' <summary>The program must end by itself in time.</summary>
+    ''' <summary>The program must end by itself in time, and cleanly.</summary>
     Private Shared Sub Zakoncz(ByVal Program As Process, ByVal Sekundy As Integer)
         Assert.True(Program.WaitForExit(Sekundy * 1000))
+        Assert.Equal(0, Program.ExitCode)
     End Sub
 
     ''' <summary>Runs xdotool (or xwininfo) against this display; the output (window ids, the window tree) or "".</summary>
@@ -83,11 +84,11 @@ Public Class PrzelacznikiTests
         XDo("mousemove --window " & Wiersz.Trim.Split(" "c)(0) & " 5 5 click " & Przycisk)
     End Sub
 
-    ''' <summary>A value of the program's settings as Mono's registry has it on disk.</summary>
+    ''' <summary>A value of the program's settings as Mono's registry has it on disk (Nothing where it is missing).</summary>
     Private Shared Function NaDysku(ByVal Grupa As String, ByVal Nazwa As String) As String
         Dim Plik As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "registry", "CurrentUser", "software", "pelrimex", NazwaApl.ToLower, Grupa.ToLower, "values.xml")
-        If Not File.Exists(Plik) Then Return ""
-        Return If(Xml.Linq.XDocument.Load(Plik).Root.Elements("value").Where(Function(w) w.Attribute("name").Value = Nazwa).Select(Function(w) w.Value).FirstOrDefault, "")
+        If Not File.Exists(Plik) Then Return Nothing
+        Return Xml.Linq.XDocument.Load(Plik).Root.Elements("value").Where(Function(w) w.Attribute("name").Value = Nazwa).Select(Function(w) w.Value).FirstOrDefault
     End Function
 
     <Fact>
@@ -130,6 +131,23 @@ Public Class PrzelacznikiTests
         End Using
         Assert.Equal("5260001246", NaDysku("Dane klienta", "NIP"))
         Assert.Equal("221234567", NaDysku("Dane klienta", "telefon do sklepu"))
+    End Sub
+
+    <Fact>
+    Public Sub KonfiguracjaKCFirmaZapisujeWykluczoneGrupyNaDysku()
+        Wyczysc()
+        KCFirmaTests.UtworzBaze()
+        Ustaw("http://127.0.0.1:" & PortProfitCard, "Lokalizację bazy danych programu KC-Firma", KCFirmaTests.Plik, "Wykluczenia towarów z systemu lojalnościowego", "wg CALVINEX-Transfer")
+        ZapiszParam("Wykluczone grupy towarowe", "2", "")
+        Using Program As Process = Uruchom("/KONF_KCFIRMA")
+            Okno(Program, "Dodatkowe zabezpieczenie")
+            XDo("type --delay 50 ""MR Transfer""")
+            XDo("key Return")
+            ' The window lists the groups with the stored one ticked; OK deletes the group and writes it again.
+            Kliknij(Okno(Program, "programem KC-Firma"), "OK")
+            Zakoncz(Program, 5)
+        End Using
+        Assert.Equal("", NaDysku("Wykluczone grupy towarowe", "2"))
     End Sub
 
     <Fact>
