@@ -86,9 +86,14 @@ Public Class PrzelacznikiTests
 
     ''' <summary>A value of the program's settings as Mono's registry has it on disk (Nothing where it is missing).</summary>
     Private Shared Function NaDysku(ByVal Grupa As String, ByVal Nazwa As String) As String
-        Dim Plik As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "registry", "CurrentUser", "software", "pelrimex", NazwaApl.ToLower, Grupa.ToLower, "values.xml")
+        Dim Plik As String = Path.Combine(FolderGrupy(Grupa), "values.xml")
         If Not File.Exists(Plik) Then Return Nothing
         Return Xml.Linq.XDocument.Load(Plik).Root.Elements("value").Where(Function(w) w.Attribute("name").Value = Nazwa).Select(Function(w) w.Value).FirstOrDefault
+    End Function
+
+    ''' <summary>The folder of a settings group in Mono's registry on disk.</summary>
+    Private Shared Function FolderGrupy(ByVal Grupa As String) As String
+        Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "registry", "CurrentUser", "software", "pelrimex", NazwaApl.ToLower, Grupa.ToLower)
     End Function
 
     <Fact>
@@ -139,6 +144,9 @@ Public Class PrzelacznikiTests
         KCFirmaTests.UtworzBaze()
         Ustaw("http://127.0.0.1:" & PortProfitCard, "Lokalizację bazy danych programu KC-Firma", KCFirmaTests.Plik, "Wykluczenia towarów z systemu lojalnościowego", "wg CALVINEX-Transfer")
         ZapiszParam("Wykluczone grupy towarowe", "2", "")
+        ' UtworzBaze deleted the group's folder while this process keeps the group's handler, as the program did:
+        ' the folder is made again, so that the stored group reaches the disk for the program.
+        Directory.CreateDirectory(FolderGrupy("Wykluczone grupy towarowe"))
         Using Program As Process = Uruchom("/KONF_KCFIRMA")
             Okno(Program, "Dodatkowe zabezpieczenie")
             XDo("type --delay 50 ""MR Transfer""")
