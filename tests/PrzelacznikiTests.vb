@@ -78,6 +78,23 @@ Public Class PrzelacznikiTests
         End Using
     End Sub
 
+    ''' <summary>Gives the configuration password in the password window.</summary>
+    Private Shared Sub Haslo(ByVal Program As Process)
+        Okno(Program, "Dodatkowe zabezpieczenie")
+        XDo("type --delay 50 ""MR Transfer""")
+        XDo("key Return")
+    End Sub
+
+    ''' <summary>Waits for a window that the list did not hold before; Nothing after 20 s.</summary>
+    Private Shared Function Nowe(ByVal Lista As Func(Of String()), ByVal Stare() As String) As String
+        Dim Nowy As String = Nothing
+        Czekaj(Function()
+                   Nowy = Lista().Except(Stare).FirstOrDefault
+                   Return Nowy IsNot Nothing
+               End Function)
+        Return Nowy
+    End Function
+
     ''' <summary>Clicks the control of the window that shows this text (each control is an X window named by its text).</summary>
     Private Shared Sub Kliknij(ByVal Okno As String, ByVal Napis As String, Optional ByVal Przycisk As Integer = 1)
         Dim Wiersz As String = XDo("-tree -id " & Okno, "xwininfo").Split(CChar(vbLf)).First(Function(w) w.Contains("""" & Napis & """:"))
@@ -103,9 +120,7 @@ Public Class PrzelacznikiTests
             HipermarketTests.UtworzBaze("INSERT INTO ParagonyNaglowki VALUES (1, 101, 1, '2026-12-01', '10:20:30', 1234, '2000000000011')")
             HipermarketTests.Konfiguruj(ProfitCard.Adres)
             Using Program As Process = Uruchom("/KONF_PROFITCARD")
-                Okno(Program, "Dodatkowe zabezpieczenie")
-                XDo("type --delay 50 ""MR Transfer""")
-                XDo("key Return")
+                Haslo(Program)
                 ' The Test reads a card from the warehouse program that the switch found (Hipermarket) and asks the server.
                 Dim Ustawienia As String = Okno(Program, "serwerem ProfitCard")
                 Kliknij(Ustawienia, "Test")
@@ -126,9 +141,7 @@ Public Class PrzelacznikiTests
         PCMarketTests.Konfiguruj("http://127.0.0.1:" & PortProfitCard, "True", "True")
         ZapiszParam("Dane klienta", "Nazwa firmy", "") : ZapiszParam("Dane klienta", "NIP", "")
         Using Program As Process = Uruchom("/DANE_FIRMY")
-            Okno(Program, "Dodatkowe zabezpieczenie")
-            XDo("type --delay 50 ""MR Transfer""")
-            XDo("key Return")
+            Haslo(Program)
             ' The switch found PC-Market, so the window offers the import from its database.
             Kliknij(Okno(Program, "Brak danych klienta"), "Yes")
             Kliknij(Okno(Program, "Dane klienta"), "OK")
@@ -148,9 +161,7 @@ Public Class PrzelacznikiTests
         ' the folder is made again, so that the stored group reaches the disk for the program.
         Directory.CreateDirectory(FolderGrupy("Wykluczone grupy towarowe"))
         Using Program As Process = Uruchom("/KONF_KCFIRMA")
-            Okno(Program, "Dodatkowe zabezpieczenie")
-            XDo("type --delay 50 ""MR Transfer""")
-            XDo("key Return")
+            Haslo(Program)
             ' The window lists the groups with the stored one ticked; OK deletes the group and writes it again.
             Kliknij(Okno(Program, "programem KC-Firma"), "OK")
             Zakoncz(Program, 5)
@@ -178,20 +189,13 @@ Public Class PrzelacznikiTests
         Dim Stare() As String = Ikony()
         Using Program As Process = Uruchom("")
             ' The program's icon: the window that docks in the tray host's panel.
-            Dim Ikona As String = Nothing
-            Czekaj(Function()
-                       Ikona = Ikony().Except(Stare).FirstOrDefault
-                       Return Ikona IsNot Nothing
-                   End Function)
+            Dim Ikona As String = Nowe(Ikony, Stare)
             Threading.Thread.Sleep(1000)
             ' The menu, the top-level window without a name that the right click shows: its last item, "Zakończ działanie programu", then Yes.
-            Dim Bez() As String = XDo("search --onlyvisible --maxdepth 1 --name ""^$""").Split(CChar(vbLf))
+            Dim BezNazwy As Func(Of String()) = Function() XDo("search --onlyvisible --maxdepth 1 --name ""^$""").Split(CChar(vbLf))
+            Dim Bez() As String = BezNazwy()
             XDo("mousemove --window " & Ikona & " 10 10 click 3")
-            Dim Menu As String = Nothing
-            Czekaj(Function()
-                       Menu = XDo("search --onlyvisible --maxdepth 1 --name ""^$""").Split(CChar(vbLf)).Except(Bez).FirstOrDefault
-                       Return Menu IsNot Nothing
-                   End Function)
+            Dim Menu As String = Nowe(BezNazwy, Bez)
             Threading.Thread.Sleep(500)
             Dim Wysokosc As Integer = CInt(XDo("-id " & Menu, "xwininfo").Split(CChar(vbLf)).First(Function(w) w.Contains("Height:")).Split(":"c)(1))
             XDo("mousemove --window " & Menu & " 150 " & (Wysokosc - 13) & " click 1")
