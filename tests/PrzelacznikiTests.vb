@@ -6,6 +6,7 @@ Public Class PrzelacznikiTests
     Implements IDisposable
 
     Private Zaczety As Integer
+    Private ReadOnly Bledy As New Text.StringBuilder
 
     ''' <summary>A program left running by a failed test is ended: a second one would hand over to it and end.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -22,19 +23,22 @@ Public Class PrzelacznikiTests
             Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza & "\\" & Grupa).Flush()
         Next
         Dim Program As String = Path.Combine(Serwer.Katalog, "src", "bin", "Debug", "net48", "MRTransferApplication.exe")
-        Dim Start As New ProcessStartInfo("mono", """" & Program & """ " & Przelaczniki) With {.UseShellExecute = False}
+        Dim Start As New ProcessStartInfo("mono", """" & Program & """ " & Przelaczniki) With {.UseShellExecute = False, .RedirectStandardError = True}
         If Proxy <> "" Then
             Start.EnvironmentVariables("http_proxy") = Proxy
             Start.EnvironmentVariables("no_proxy") = "127.0.0.1,localhost"
         End If
         Uruchom = Process.Start(Start)
         Zaczety = Uruchom.Id
+        AddHandler Uruchom.ErrorDataReceived, Sub(Nadawca, Wiersz) Bledy.AppendLine(Wiersz.Data)
+        Uruchom.BeginErrorReadLine()
     End Function
 
-    ''' <summary>The program must end by itself in time, and cleanly.</summary>
-    Private Shared Sub Zakoncz(ByVal Program As Process, ByVal Sekundy As Integer)
-        Assert.True(Program.WaitForExit(Sekundy * 1000))
-        Assert.Equal(0, Program.ExitCode)
+    ''' <summary>The program must end by itself in time, and cleanly; otherwise the failure shows what it wrote to stderr.</summary>
+    Private Sub Zakoncz(ByVal Program As Process, ByVal Sekundy As Integer)
+        Assert.True(Program.WaitForExit(Sekundy * 1000), Bledy.ToString)
+        Program.WaitForExit()
+        Assert.True(Program.ExitCode = 0, "Exit code " & Program.ExitCode & vbLf & Bledy.ToString)
     End Sub
 
     ''' <summary>Runs xdotool (or xwininfo) against this display; the output (window ids, the window tree) or "".</summary>
