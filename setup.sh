@@ -22,7 +22,7 @@ if [ -z "${DISPLAY:-}" ]; then
   Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   export DISPLAY=:77
   sleep 1
-  pgrep -x trayer >/dev/null || trayer --edge top --align right --widthtype pixel --width 200 --height 24 >/dev/null 2>&1 &  # the tray host a desktop has
+  xdotool search --classname panel >/dev/null 2>&1 || trayer --edge top --align right --widthtype pixel --width 200 --height 24 >/dev/null 2>&1 &  # the tray host a desktop has
   sleep 1
 fi
 export MONO_IOMAP=all
