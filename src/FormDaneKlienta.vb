@@ -124,7 +124,7 @@ Public Class FormDaneKlienta
                 Koma.CommandText = "SELECT ParWartosc" & vbCrLf & _
                     "FROM Konfig" & vbCrLf & _
                     "WHERE ParGrupa = 'Firma' AND ParNazwa = 'EMail'" & vbCrLf
-                Me.TextEmail.Text &= Koma.ExecuteScalar
+                Me.TextEmail.Text = Koma.ExecuteScalar
 
             ElseIf NazwaProgramuMag = "Sklep Zaldazo" Then
                 Koma.CommandText = "SELECT CPCONVERT(620,1250,f_nazwa) as NazwaFirmy" & vbCrLf & _

@@ -100,6 +100,7 @@ Public Class FormHipermarket
           LblSterownik.Text = "Brak sterownika"
           ButPobierzSterownik.Visible = True
         End If
+        DriverKey.Close()
       Else
         ' Without the ODBCINST.INI key, driver presence is unknown, so no download is offered.
         LblSterownik.Text = "---"

@@ -309,7 +309,7 @@ Public Class FormKCFirma
 
             MyOdbcCommand.CommandText = "SELECT COUNT(*) AS `Ile`" & Chr(13) & Chr(10) _
                                      & "FROM `DokFin` AS `f`" & Chr(13) & Chr(10) _
-                                     & "WHERE `f`.`Rodzaj` = 'PA' AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM/dd/yy") & "#" & Chr(13) & Chr(10)
+                                     & "WHERE `f`.`Rodzaj` = 'PA' AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM\/dd\/yy") & "#" & Chr(13) & Chr(10)
             Informacje &= Chr(13) & Chr(10) _
                        & "Liczba wszystkich paragonów w dniu poprzednim: " & MyOdbcCommand.ExecuteScalar
 
@@ -319,7 +319,7 @@ Public Class FormKCFirma
                                      & "WHERE `f`.`Rodzaj` = 'PA'" & Chr(13) & Chr(10) _
                                      & " AND `f`.`IdKontrahenta` > 1" & Chr(13) & Chr(10) _
                                      & " AND MID(`k`.`KodKontr`,4,10) <> '1111111111'" & Chr(13) & Chr(10) _
-                                     & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM/dd/yy") & "#" & Chr(13) & Chr(10)
+                                     & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM\/dd\/yy") & "#" & Chr(13) & Chr(10)
             Informacje &= Chr(13) & Chr(10) _
                        & "Liczba paragonów z kartami klienta w dniu poprzednim: " & MyOdbcCommand.ExecuteScalar
 
@@ -330,7 +330,7 @@ Public Class FormKCFirma
                                          & "FROM `DokFin` AS `f`" & Chr(13) & Chr(10) _
                                          & "INNER JOIN `Kontrahenci` AS `k` ON `f`.`IdKontrahenta` = `k`.`Id`" & Chr(13) & Chr(10) _
                                          & "WHERE `f`.`Rodzaj` = 'PA'" & Chr(13) & Chr(10) _
-                                         & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM/dd/yy") & "#" & Chr(13) & Chr(10) _
+                                         & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM\/dd\/yy") & "#" & Chr(13) & Chr(10) _
                                          & " AND `f`.`IdKontrahenta` > 1" & Chr(13) & Chr(10) _
                                          & " AND MID(`k`.`KodKontr`,4,10) <> '1111111111'" & Chr(13) & Chr(10) _
                                          & " AND MID(`k`.`KodKontr`,1," & FiltrPrefiksKarty.Trim.Length & ") = '" & FiltrPrefiksKarty.Trim & "'"
@@ -362,7 +362,7 @@ Public Class FormKCFirma
 
                 MyOdbcCommand.CommandText = "SELECT COUNT(*) AS `Ile`" & Chr(13) & Chr(10) _
                                          & "FROM `DokFin` AS `f`" & Chr(13) & Chr(10) _
-                                         & "WHERE `f`.`Rodzaj` = 'PA' AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM/dd/yy") & "#" & Chr(13) & Chr(10) _
+                                         & "WHERE `f`.`Rodzaj` = 'PA' AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM\/dd\/yy") & "#" & Chr(13) & Chr(10) _
                                          & Chr(13) & Chr(10) _
                                          & " AND MID(`f`.`Nr`,LEN(`f`.`Nr`)-4,1)='#'" & Chr(13) & Chr(10) _
                                          & " AND MID(`f`.`Nr`,LEN(`f`.`Nr`)-3,2) IN (" & DwucyfroweId & ")" & Chr(13) & Chr(10)
@@ -375,7 +375,7 @@ Public Class FormKCFirma
                                          & "WHERE `f`.`Rodzaj` = 'PA'" & Chr(13) & Chr(10) _
                                          & " AND `f`.`IdKontrahenta` > 1" & Chr(13) & Chr(10) _
                                          & " AND MID(`k`.`KodKontr`,4,10) <> '1111111111'" & Chr(13) & Chr(10) _
-                                         & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM/dd/yy") & "#" & Chr(13) & Chr(10) _
+                                         & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM\/dd\/yy") & "#" & Chr(13) & Chr(10) _
                                          & Chr(13) & Chr(10) _
                                          & " AND MID(`f`.`Nr`,LEN(`f`.`Nr`)-4,1)='#'" & Chr(13) & Chr(10) _
                                          & " AND MID(`f`.`Nr`,LEN(`f`.`Nr`)-3,2) IN (" & DwucyfroweId & ")" & Chr(13) & Chr(10)
@@ -387,7 +387,7 @@ Public Class FormKCFirma
                                              & "FROM `DokFin` AS `f`" & Chr(13) & Chr(10) _
                                              & "INNER JOIN `Kontrahenci` AS `k` ON `f`.`IdKontrahenta` = `k`.`Id`" & Chr(13) & Chr(10) _
                                              & "WHERE `f`.`Rodzaj` = 'PA'" & Chr(13) & Chr(10) _
-                                             & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM/dd/yy") & "#" & Chr(13) & Chr(10) _
+                                             & " AND `f`.`DataWystawienia` = #" & Now.AddDays(-1).ToString("MM\/dd\/yy") & "#" & Chr(13) & Chr(10) _
                                              & " AND `f`.`IdKontrahenta` > 1" & Chr(13) & Chr(10) _
                                              & " AND MID(`k`.`KodKontr`,4,10) <> '1111111111'" & Chr(13) & Chr(10) _
                                              & " AND MID(`k`.`KodKontr`,1," & FiltrPrefiksKarty.Trim.Length & ") = '" & FiltrPrefiksKarty.Trim & "'" & Chr(13) & Chr(10) _

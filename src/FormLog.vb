@@ -1,9 +1,12 @@
 Public Class FormLog
 
     Private Sub FormLog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Cancelling every close keeps this instance undisposed, so it can be shown again later.
-        e.Cancel = True
-        Hide()
+        ' Cancelling the user's close keeps this instance undisposed, so it can be shown again later;
+        ' an application exit or a Windows shutdown closes it.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Hide()
+        End If
     End Sub
 
     Private Sub FormLog_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load

@@ -238,7 +238,8 @@ Partial Public Class FormMain
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Ignorowanie usług i opakowań zwrotnych", "Pomijaj zwrot opakowań w kwocie premiowanej", "False") = "True" Then CzyUslugiZwrotnePremiowanejKwoty = True
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Identyfikator grupy asortymentowej", "False") = "True" Then CzyGrupaTowarowa = True
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Nazwa grupy asortymentowej", "False") = "True" Then CzyGrupaTowarowaNazwa = True
-        If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Kod grupy asortymentowej", "False") = "True" Then CzyGrupaTowarowaKod = True
+        ' Only the KC-Firma and Sklep Zaldazo item queries select a group code (KodGrupy).
+        If (NazwaProgramuMag = "KC-Firma" Or NazwaProgramuMag = "Sklep Zaldazo") AndAlso OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Kod grupy asortymentowej", "False") = "True" Then CzyGrupaTowarowaKod = True
         CzyNazwa = True
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Typ (Towar/Usługa/Opakowanie)", "False") = "True" Then CzyTyp = True
         If OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Czy podlega rabatowaniu/naliczaniu punktów", "False") = "True" Then CzyRabatowanie = True
@@ -538,8 +539,8 @@ Partial Public Class FormMain
                     StrComm.CommandText = StrComm.CommandText _
                         & "SELECT COUNT(*) AS Ile" _
                         & vbCrLf & "FROM Paragon" _
-                        & vbCrLf & "WHERE Aktywny = 1 AND IloscPoz > 0 AND DataCzas >= '" & Now.ToString("yyyy-MM-dd") & "'" _
-                        & vbCrLf & "  AND ParId >= " & NrRaportuFiskalnegoOstatnieID _
+                        & vbCrLf & "WHERE Aktywny = 1 AND IloscPoz > 0 AND DataCzas >= '" & DataPocz.ToString("yyyy-MM-dd") & "'" _
+                        & vbCrLf & "  AND ParId > " & NrRaportuFiskalnegoOstatnieID _
                         & vbCrLf
                     If Prefiks.Trim <> "" Then
                         StrComm.CommandText = StrComm.CommandText _

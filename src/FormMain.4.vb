@@ -422,6 +422,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            formZ.Dispose()
         End If
     End Sub
 
@@ -441,6 +442,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            formZ.Dispose()
         End If
     End Sub
 
@@ -460,6 +462,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            formZ.Dispose()
         End If
     End Sub
 
@@ -479,6 +482,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            formZ.Dispose()
         End If
     End Sub
 
@@ -498,6 +502,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            formZ.Dispose()
         End If
     End Sub
 
@@ -517,6 +522,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            formZ.Dispose()
         End If
     End Sub
 

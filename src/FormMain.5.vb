@@ -23,6 +23,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
+            FormDodZabezpiec.Dispose()
         End If
     End Sub
 
@@ -41,6 +42,7 @@ Partial Public Class FormMain
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
+            FormDodZabezpiec.Dispose()
         End If
     End Sub
 

@@ -92,6 +92,8 @@ Public Class FormProfitCard
             If rsHndl.Read AndAlso rsHndl.Item(0) IsNot DBNull.Value Then
                 NumerKarty = CStr(rsHndl.Item(0))
             End If
+            rsHndl.Close()
+            Con.Close()
 
             If NumerKarty = "" Then
                 NumerKarty = InputBox("Podaj przykładowy numer karty", "")
@@ -168,7 +170,7 @@ Public Class FormProfitCard
                         Dim strIndex As Integer = response.IndexOf("""error""")
                         ' "error" with its quotes is 7 characters, so +8 starts just after the
                         ' following colon.
-                        Dim strEror As String = response.Substring(strIndex + 8)
+                        Dim strEror As String = If(strIndex < 0, response, response.Substring(strIndex + 8))
                         MessageBox.Show("Test połączenia zakończony pomyślnie, ale serwer zwrócił komunikat:" & vbCrLf &
                                          strEror.Replace("}", ""), "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If

@@ -130,6 +130,7 @@ Public Class FormRaportowanieErr
 
                 'WYSŁANIE MAILA
                 SMTP.Send(email_wiad)
+                SMTP.Dispose()
                 MessageBox.Show("Wiadomość testowa wysłana", "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 MessageBox.Show("Podaj adresy email do których ma być wysyłana wiadomość.", "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -119,9 +119,8 @@ Public Class FormSklepZaldazo
             End If
             Dim KatalogZBazami As String
             ' Ensures exactly one trailing backslash, so "C:\Sklep\" becomes "C:\Sklep\" and not
-            ' "C:\Sklep\\".
-            KatalogZBazami = TextKatalogBaz.Text.Trim & "\"
-            KatalogZBazami = KatalogZBazami.Replace("\\", "\")
+            ' "C:\Sklep\\"; a share's leading "\\" stays.
+            KatalogZBazami = TextKatalogBaz.Text.Trim.TrimEnd("\"c) & "\"
 
             ' Must match the target folder in KopiujBaze, because ODBC reads these copies rather
             ' than the shop's own files.

@@ -149,7 +149,9 @@ Module ModuleFunkcje
                 If StaryParamKey Is Nothing Then
                     Return WartoscDomyslna
                 End If
-                Return CStr(StaryParamKey.GetValue(NazwaParam, WartoscDomyslna))
+                sTmp = CStr(StaryParamKey.GetValue(NazwaParam, WartoscDomyslna))
+                StaryParamKey.Close()
+                Return sTmp
             End If
             sTmp = CStr(ParamKey.GetValue(NazwaParam, WartoscDomyslna))
             ' Closed after reading: under Mono a key left open keeps its folder's handler, and a group
@@ -173,7 +175,9 @@ Module ModuleFunkcje
                 If StaryParamKey Is Nothing Then
                     Return WartoscDomyslna
                 End If
-                Return CStr(StaryParamKey.GetValue(NazwaParam, WartoscDomyslna))
+                sTmp = CStr(StaryParamKey.GetValue(NazwaParam, WartoscDomyslna))
+                StaryParamKey.Close()
+                Return sTmp
             End If
             sTmp = CStr(ParamKey.GetValue(NazwaParam, WartoscDomyslna))
             ' Closed after reading: under Mono a key left open keeps its folder's handler, and a group
@@ -692,6 +696,7 @@ Module ModuleFunkcje
                     End Try
                 Next
             End Try
+            SmptK.Dispose()
 
 
             ' One successful send, even to a single recipient, records the timestamp. Recipients

@@ -14,7 +14,7 @@ Public Class Szyfrowanie
 
     Friend WriteOnly Property Klucz() As String
         Set(ByVal value As String)
-            If passPhrase.Length > 0 Then
+            If value.Length > 0 Then
                 passPhrase = value
             End If
         End Set

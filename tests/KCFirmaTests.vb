@@ -55,8 +55,16 @@ Public Class KCFirmaTests
             Assert.True(Okno.GroupGrupy.Visible)
             Assert.Equal({"Alkohole", "Opakowania", "Spożywcze"}, Okno.CheckedListaGrup.Items.Cast(Of Object).Select(Function(g) g.ToString).ToArray)
             Okno.CheckedListaGrup.SetItemChecked(2, True)
-            Wywolaj(Okno, "ButTest_Click", Okno.ButTest, EventArgs.Empty)
+            ' Under Polish settings too, where the culture's date separator is a dot.
+            Dim Kultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pl-PL")
+            Try
+                Wywolaj(Okno, "ButTest_Click", Okno.ButTest, EventArgs.Empty)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = Kultura
+            End Try
             Assert.Contains("Liczba wszystkich paragonów: 5" & vbCrLf & "Liczba paragonów z kartami klienta: 4", Widziane.Single)
+            Assert.Contains("Liczba paragonów z kartami klienta w dniu poprzednim: 0", Widziane.Single)
             Assert.Contains("Dane sklepu: " & vbCrLf & "Firma KC" & vbCrLf & "ul. Polna 1", Widziane.Single)
             Wywolaj(Okno, "ButOK_Click", Okno.ButOK, EventArgs.Empty)
             Assert.True(Okno.IsDisposed)

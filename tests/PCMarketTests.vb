@@ -24,7 +24,7 @@ Public Class PCMarketTests
             "CREATE TABLE PozPar (ParId INTEGER, Kolejnosc INTEGER, TowId INTEGER, Ilosc DECIMAL(15,3), WartoscBrutto DECIMAL(15,2))",
             "CREATE TABLE Towar (TowId INTEGER, Kod VARCHAR(20), Nazwa VARCHAR(60), Stawka INTEGER, AsId INTEGER, Akcyzowy INTEGER, TypTowaru INTEGER)",
             "CREATE TABLE Asort (AsId INTEGER, Nazwa VARCHAR(40))",
-            "INSERT INTO Konfig VALUES ('Firma', 'Nazwa1', 'Market'), ('Firma', 'Nazwa2', 'Sp. z o.o.'), ('Firma', 'Ulica', 'ul. Polna 1'), ('Firma', 'Kod', '00-001'), ('Firma', 'Miasto', 'Warszawa'), ('Firma', 'Nip', '5260001246'), ('Firma', 'Telefon', '221234567')",
+            "INSERT INTO Konfig VALUES ('Firma', 'Nazwa1', 'Market'), ('Firma', 'Nazwa2', 'Sp. z o.o.'), ('Firma', 'Ulica', 'ul. Polna 1'), ('Firma', 'Kod', '00-001'), ('Firma', 'Miasto', 'Warszawa'), ('Firma', 'Nip', '5260001246'), ('Firma', 'Telefon', '221234567'), ('Firma', 'EMail', 'biuro@market.example')",
             "INSERT INTO Asort VALUES (1, 'Pieczywo'), (3, 'Słodycze')",
             "INSERT INTO Towar VALUES (1, '5901234123457', 'Chleb', 0, 1, 0, 0), (4, '5900000000004', 'Czekolada', 2300, 3, 0, 0)",
             "INSERT INTO Regula VALUES (1, 'Bez punktów', NULL, NULL, 11, 1)", "INSERT INTO RegulaAsort VALUES (1, 3)",
@@ -68,6 +68,8 @@ Public Class PCMarketTests
             Okno.ButOK.PerformClick()
             Assert.True(Okno.IsDisposed)
             Assert.Equal("", OdczytParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Kod grupy asortymentowej", ""))
+            ' A group code ticked for another program stays in the settings and is not asked of PC-Market's items.
+            ZapiszParam("Konfiguracja połączenia z bazą danych", "Przesyłanie informacji dodatkowych", "Kod grupy asortymentowej", "True")
             Dim Glowne As FormMain = UruchomIWyslij()
             Try
                 Dim Wyslane As String = ProfitCard.Pobierz("/transactions")

@@ -143,7 +143,7 @@ Public Class PrzelacznikiTests
         Wyczysc()
         PCMarketTests.UtworzBaze()
         PCMarketTests.Konfiguruj("http://127.0.0.1:" & PortProfitCard, "True", "True")
-        ZapiszParam("Dane klienta", "Nazwa firmy", "") : ZapiszParam("Dane klienta", "NIP", "")
+        ZapiszParam("Dane klienta", "Nazwa firmy", "") : ZapiszParam("Dane klienta", "NIP", "") : ZapiszParam("Dane klienta", "e-mail", "stary@sklep.example")
         Using Program As Process = Uruchom("/DANE_FIRMY")
             Haslo(Program)
             ' The switch found PC-Market, so the window offers the import from its database.
@@ -153,6 +153,7 @@ Public Class PrzelacznikiTests
         End Using
         Assert.Equal("5260001246", NaDysku("Dane klienta", "NIP"))
         Assert.Equal("221234567", NaDysku("Dane klienta", "telefon do sklepu"))
+        Assert.Equal("biuro@market.example", NaDysku("Dane klienta", "e-mail"))
     End Sub
 
     <Fact>

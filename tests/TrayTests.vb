@@ -49,6 +49,12 @@ Public Class TrayTests
             Assert.True(Glowne.FormLoga.Visible)
             Glowne.FormLoga.ButZamknij.PerformClick()
             Assert.False(Glowne.FormLoga.Visible)
+            ' The user's close hides the window for later; a Windows shutdown is not held up by it.
+            Glowne.FormLoga.Show() : Glowne.FormLoga.Close()
+            Assert.False(Glowne.FormLoga.Visible Or Glowne.FormLoga.IsDisposed)
+            Dim Zamykanie As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+            Wywolaj(Glowne.FormLoga, "OnFormClosing", Zamykanie)
+            Assert.False(Zamykanie.Cancel)
         Finally
             Wywolaj(Glowne, "ZakonczIZamknij")
         End Try

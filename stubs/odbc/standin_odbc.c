@@ -389,9 +389,9 @@ static char *rewrite_sql(const char *s, int dialect)
             size_t e = skip_quoted(s, i); bput(&o, s + i, e - i); i = e; prev = c == '\'' ? T_STR : T_OTHER; continue;
         }
         if (c == '#' && dialect == D_ACCESS) {                 /* #MM/dd/yy# or #MM/dd/yyyy# */
-            int m, d, y, n = 0; char s1, s2;                  /* separator may be / . or - (culture) */
+            int m, d, y, n = 0; char s1, s2;                  /* separator / or - */
             if (sscanf(s + i + 1, "%d%c%d%c%d%n", &m, &s1, &d, &s2, &y, &n) == 5 && s[i + 1 + n] == '#' &&
-                strchr("/.-", s1) && s1 == s2) {
+                strchr("/-", s1) && s1 == s2) {
                 if (y < 100) y += y < 30 ? 2000 : 1900;
                 char t[32]; snprintf(t, sizeof t, "'%04d-%02d-%02d'", y, m, d);
                 bputs(&o, t); i += n + 2; prev = T_STR; continue;
