@@ -1,7 +1,7 @@
 #!/usr/bin/env python3
 """Test stand-in for the ProfitCard loyalty server (not the real service).
 
-Written from the program's own calls (FormMain.3.vb Wysylaj, FormMain.4.vb
+Written from the program's own calls (FormMain.Wysylanie.vb Wysylaj, FormMain.TimeryIPrzyciski.vb
 CzyDobryStatus/UzupelnijStatusyOk, FormProfitCard.vb ButTest_Click). It accepts
 the form POSTs (application/x-www-form-urlencoded) with action=AddPoints and
 action=GetCardDetails, on any path, and answers JSON the way the program reads it:
@@ -39,7 +39,7 @@ from datetime import datetime
 from http.server import BaseHTTPRequestHandler, ThreadingHTTPServer
 from urllib.parse import parse_qs, urlsplit
 
-# Texts the program treats as "handled, go on" (FormMain.4.vb UzupelnijStatusyOk).
+# Texts the program treats as "handled, go on" (FormMain.TimeryIPrzyciski.vb UzupelnijStatusyOk).
 OK_STATUSES = [
     "Żądanie wykonane poprawnie",
     "Błędny numer karty",

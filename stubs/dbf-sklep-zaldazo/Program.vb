@@ -1,5 +1,5 @@
 ' Test stand-in for the outside helper dbf-sklep-zaldazo.exe (not the original tool).
-' The program starts it with Shell (FormMain.5.vb KopiujBaze, FormSklepZaldazo.vb) as
+' The program starts it with Shell (FormMain.MenuKontekstowe.vb KopiujBaze, FormSklepZaldazo.vb) as
 '     <StartupPath>\dbf-sklep-zaldazo.exe "<source folder>\" "<target folder>\" "<TABLE>.DBF"
 ' and then only checks that <target folder>\<TABLE>.DBF exists. This copies that table
 ' file (and its memo file .FPT/.DBT of the same name, if there is one) from the source
