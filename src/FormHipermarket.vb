@@ -14,10 +14,10 @@ Public Class FormHipermarket
     TextBaza.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Baza danych programu " & NazwaProgramuMagKonf, "")
     TextUser.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu " & NazwaProgramuMagKonf, "Admin")
     ' The driver is read and saved under the Hipermarket key, the one that DajPolaczenie reads.
-    Dim TestCombo As String = OdczytParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu " & NazwaProgramuMagKonf, "")
+    Dim ZapisanySterownik As String = OdczytParam("Konfiguracja połączenia z bazą danych", "Sterownik bazy danych programu " & NazwaProgramuMagKonf, "")
     ' The stored driver name looks like "MySQL ODBC 5.1 Driver", so "5.1" sits at index 11. An
     ' empty or unknown value falls back to 3.51.
-    If TestCombo.IndexOf("5.1") > 0 Then
+    If ZapisanySterownik.IndexOf("5.1") > 0 Then
       ComboWersjaMysqlOdbc.Text = "5.1"
     Else
       ComboWersjaMysqlOdbc.Text = "3.51"
@@ -75,11 +75,11 @@ Public Class FormHipermarket
     End Try
 
     ' This runs after the combo is set because the driver check reads its text.
-    SprawdzSterwonik()
+    SprawdzSterownik()
   End Sub
 
 
-  Private Sub SprawdzSterwonik()
+  Private Sub SprawdzSterownik()
     Dim DriverKey As RegistryKey
     Try
       DriverKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\ODBC\\ODBCINST.INI", False)
@@ -280,7 +280,7 @@ Public Class FormHipermarket
   ''' Re-checks the driver for the newly selected version.
   ''' </summary>
   Private Sub ComboWersjaMysqlOdbc_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboWersjaMysqlOdbc.SelectedIndexChanged
-    SprawdzSterwonik()
+    SprawdzSterownik()
   End Sub
 
 End Class

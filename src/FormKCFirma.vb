@@ -30,10 +30,10 @@ Public Class FormKCFirma
         TextBazaKCFirma.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Lokalizację bazy danych programu " & NazwaProgramuMagKonf, "")
         TextUser.Text = OdczytParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu " & NazwaProgramuMagKonf, "Admin")
 
-        Dim Zaszyfrowany As New Szyfrowanie
+        Dim Szyfr As New Szyfrowanie
         Try
             ' If decryption throws, the password box stays empty and the form still loads.
-            TextPass.Text = Zaszyfrowany.Decrypt(OdczytParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, ""))
+            TextPass.Text = Szyfr.Decrypt(OdczytParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, ""))
         Catch ex As Exception
         End Try
         Try
@@ -107,10 +107,10 @@ Public Class FormKCFirma
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Lokalizację bazy danych programu " & NazwaProgramuMagKonf, TextBazaKCFirma.Text.Trim)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu " & NazwaProgramuMagKonf, TextUser.Text.Trim)
 
-            Dim Zaszyfrowany As New Szyfrowanie
+            Dim Szyfr As New Szyfrowanie
             Try
                 ' If encryption throws, the previously stored password is not overwritten.
-                ZapiszParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, Zaszyfrowany.Encrypt(TextPass.Text))
+                ZapiszParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, Szyfr.Encrypt(TextPass.Text))
             Catch ex As Exception
             End Try
 
@@ -267,7 +267,7 @@ Public Class FormKCFirma
                 FiltrPrefiksKarty = TextPrefiksKarty.Text.Trim
             End If
 
-            Dim Niepotrzebne As Integer
+            Dim IleTowarow As Integer
 
             ' This joins Nazwa1 to Nazwa6 from Konfig, putting CRLF before each non-null field.
             ' For example, "A", null, "B" gives CRLF A CRLF B. If every field is null, the result
@@ -287,7 +287,7 @@ Public Class FormKCFirma
                                      & "FROM `Towary`" & Chr(13) & Chr(10) _
                                      & "WHERE `Status` = 1" & Chr(13) & Chr(10)
             ' This active-product count is what decides the return value when called from OK.
-            Niepotrzebne = MyOdbcCommand.ExecuteScalar
+            IleTowarow = MyOdbcCommand.ExecuteScalar
 
             MyOdbcCommand.CommandText = "SELECT COUNT(*) AS `Ile`" & Chr(13) & Chr(10) _
                                      & "FROM `DokFin`" & Chr(13) & Chr(10) _
@@ -410,7 +410,7 @@ Public Class FormKCFirma
 
             If PokazujInformacje Then
                 MessageBox.Show(Informacje & Chr(13) & Chr(10) & "Dane sklepu: " & Adres & Chr(13) & Chr(10), "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ElseIf Niepotrzebne > 0 Then
+            ElseIf IleTowarow > 0 Then
                 Test = True
             ElseIf MessageBox.Show("Brak towarów w podanej bazie danych." & Chr(13) & Chr(10) & _
                                    "Czy chcesz zapisać aktualną konfigurację?" & Chr(13) & Chr(10), "Uwaga", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then

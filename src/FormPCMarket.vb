@@ -32,10 +32,10 @@ Public Class FormPCMarket
             ComboAutoryzacja.SelectedIndex = 1
         End If
 
-        Dim Zaszyfrowany As New Szyfrowanie
+        Dim Szyfr As New Szyfrowanie
         Try
             ' If decryption throws, the password box stays empty and the form still loads.
-            TextPass.Text = Zaszyfrowany.Decrypt(OdczytParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, ""))
+            TextPass.Text = Szyfr.Decrypt(OdczytParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, ""))
         Catch ex As Exception
         End Try
 
@@ -107,10 +107,10 @@ Public Class FormPCMarket
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Autoryzacja w programie " & NazwaProgramuMagKonf, ComboAutoryzacja.Text)
             ZapiszParam("Konfiguracja połączenia z bazą danych", "Użytkownik dostępu do bazy danych programu " & NazwaProgramuMagKonf, TextUser.Text.Trim)
 
-            Dim Zaszyfrowany As New Szyfrowanie
+            Dim Szyfr As New Szyfrowanie
             Try
                 ' If encryption throws, the previously stored password is not overwritten.
-                ZapiszParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, Zaszyfrowany.Encrypt(TextPass.Text))
+                ZapiszParam("Konfiguracja połączenia z bazą danych", "Hasło dostępu do bazy danych programu " & NazwaProgramuMagKonf, Szyfr.Encrypt(TextPass.Text))
             Catch ex As Exception
             End Try
 

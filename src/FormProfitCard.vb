@@ -121,7 +121,7 @@ Public Class FormProfitCard
             Dim response As String = ""
             Dim request As System.Net.HttpWebRequest
             Dim stream As IO.Stream
-            Dim resposeStream As IO.Stream
+            Dim responseStream As IO.Stream
             Dim HttpResp As System.Net.HttpWebResponse
 
             Try
@@ -148,18 +148,18 @@ Public Class FormProfitCard
 
                     HttpResp.GetResponseStream()
 
-                    resposeStream = HttpResp.GetResponseStream()
-                    resposeStream.ReadTimeout = 10000
+                    responseStream = HttpResp.GetResponseStream()
+                    responseStream.ReadTimeout = 10000
                     Dim buffer(511) As Byte
                     Dim count As Integer = 0
                     ' Reads 512-byte chunks until Read returns 0 at end of stream.
-                    count = resposeStream.Read(buffer, 0, buffer.Length)
+                    count = responseStream.Read(buffer, 0, buffer.Length)
 
                     While (count > 0)
                         response &= System.Text.Encoding.ASCII.GetString(buffer, 0, count)
-                        count = resposeStream.Read(buffer, 0, buffer.Length)
+                        count = responseStream.Read(buffer, 0, buffer.Length)
                     End While
-                    resposeStream.Close()
+                    responseStream.Close()
                     response = System.Text.RegularExpressions.Regex.Unescape(response)
 
                     ' Matches only "response_code":0 with no space after the colon, and not at
@@ -167,12 +167,12 @@ Public Class FormProfitCard
                     If response.IndexOf("""response_code"":0") > 0 Then
                         MessageBox.Show("Test połączenia zakończony pomyślnie", "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
-                        Dim strIndex As Integer = response.IndexOf("""error""")
+                        Dim IndeksBledu As Integer = response.IndexOf("""error""")
                         ' "error" with its quotes is 7 characters, so +8 starts just after the
                         ' following colon.
-                        Dim strEror As String = If(strIndex < 0, response, response.Substring(strIndex + 8))
+                        Dim KomunikatBledu As String = If(IndeksBledu < 0, response, response.Substring(IndeksBledu + 8))
                         MessageBox.Show("Test połączenia zakończony pomyślnie, ale serwer zwrócił komunikat:" & vbCrLf &
-                                         strEror.Replace("}", ""), "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                         KomunikatBledu.Replace("}", ""), "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 End If
 

@@ -80,8 +80,8 @@ Public Class FormRaportowanieErr
 
         Try
             If TextAdresyEmail.Text.Trim.Length > 0 Then
-                Dim Tablica() As String
-                Tablica = TextAdresyEmail.Text.Trim.Replace(" ", "").Replace(Chr(13), ";").Replace(Chr(10), ";").Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
+                Dim AdresyOdbiorcow() As String
+                AdresyOdbiorcow = TextAdresyEmail.Text.Trim.Replace(" ", "").Replace(Chr(13), ";").Replace(Chr(10), ";").Split(New String() {";"}, StringSplitOptions.RemoveEmptyEntries)
 
                 'DANE KLIENTA
                 Dim NazwaFirmy As String = OdczytParam("Dane klienta", "Nazwa firmy", "")
@@ -112,10 +112,10 @@ Public Class FormRaportowanieErr
                 email_wiad = New MailMessage
                 email_wiad.From = New MailAddress(TextEmailLogin.Text, TextEMailNazwa.Text) 'Wysyłający
 
-                For Each Tmp As String In Tablica
+                For Each AdresOdbiorcy As String In AdresyOdbiorcow
                     ' One malformed address throws and stops the whole test, so no message goes to
                     ' any recipient.
-                    email_wiad.To.Add(New MailAddress(Tmp.Trim)) 'Adres docelowy
+                    email_wiad.To.Add(New MailAddress(AdresOdbiorcy.Trim)) 'Adres docelowy
                 Next
 
                 email_wiad.Subject = "Wiadomość testowa"

@@ -124,7 +124,7 @@ Public Class FormSklepZaldazo
 
             ' Must match the target folder in KopiujBaze, because ODBC reads these copies rather
             ' than the shop's own files.
-            Dim Zmienna_temp As String = Path.GetTempPath & "CALVINEX Transfer\Kopia Baz\"
+            Dim KatalogKopiiBaz As String = Path.GetTempPath & "CALVINEX Transfer\Kopia Baz\"
             If System.IO.Directory.Exists(KatalogZBazami) = False Then
                 MessageBox.Show("Nie znaleziono katalogu z bazami: " & KatalogZBazami & vbCrLf & _
                     "Proszę wskazać poprawną lokalizację bazy danych programu " & NazwaProgramuMagKonf, "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -154,7 +154,7 @@ Public Class FormSklepZaldazo
             ' Limits the wait to 5 seconds to connect and 10 seconds per query.
             Polaczenie.ConnectionTimeout = 5
             Polaczenie.ConnectionString = "Driver={Microsoft Visual FoxPro Driver};" & _
-            "SourceType=DBF;SourceDB=" + Zmienna_temp + ";Exclusive=No;Collate=Machine;" & _
+            "SourceType=DBF;SourceDB=" + KatalogKopiiBaz + ";Exclusive=No;Collate=Machine;" & _
                 "NULL=NO;DELETED=NO;BACKGROUNDFETCH=NO;"
 
 
@@ -219,8 +219,8 @@ Public Class FormSklepZaldazo
 
         Dim KatalogSklepBazy As String = TextKatalogBaz.Text.Trim
         Dim KatalogTemp As String = Path.GetTempPath
-        Dim Zmienna_temp As String = KatalogTemp & "CALVINEX Transfer\"
-        Dim KatalogDocelowy As String = Zmienna_temp & "Kopia Baz\"
+        Dim KatalogTempProgramu As String = KatalogTemp & "CALVINEX Transfer\"
+        Dim KatalogDocelowy As String = KatalogTempProgramu & "Kopia Baz\"
 
         ' The source table must exist before any temporary folders are created.
         If System.IO.File.Exists(KatalogSklepBazy & "\" & NazwaBazy & ".DBF") = False Then
@@ -228,7 +228,7 @@ Public Class FormSklepZaldazo
         End If
         Try
             If System.IO.Directory.Exists(KatalogTemp) = False Then System.IO.Directory.CreateDirectory(KatalogTemp)
-            If System.IO.Directory.Exists(Zmienna_temp) = False Then System.IO.Directory.CreateDirectory(Zmienna_temp)
+            If System.IO.Directory.Exists(KatalogTempProgramu) = False Then System.IO.Directory.CreateDirectory(KatalogTempProgramu)
             If System.IO.Directory.Exists(KatalogDocelowy) = False Then System.IO.Directory.CreateDirectory(KatalogDocelowy)
         Catch ex As Exception
             Throw New Exception("Nie można utworzyć foldery dla baz tymczasowych")
