@@ -11,38 +11,38 @@ Partial Public Class FormMain
         ' An empty HasloKonf opens the window without a prompt. If the prompt is cancelled,
         ' nothing happens.
         If HasloKonf = "" Then
-            Dim FormDaneKlienta2 As New FormDaneKlienta
-            FormDaneKlienta2.Show()
+            Dim OknoDanychKlienta As New FormDaneKlienta
+            OknoDanychKlienta.Show()
         Else
-            Dim FormDodZabezpiec As New FormDodZabezpiecz
-            If FormDodZabezpiec.ShowDialog = DialogResult.OK Then
-                If FormDodZabezpiec.Haslo = HasloKonf Then
-                    Dim FormDaneKlienta2 As New FormDaneKlienta
-                    FormDaneKlienta2.Show()
+            Dim OknoHasła As New FormDodZabezpiecz
+            If OknoHasła.ShowDialog = DialogResult.OK Then
+                If OknoHasła.Haslo = HasloKonf Then
+                    Dim OknoDanychKlienta As New FormDaneKlienta
+                    OknoDanychKlienta.Show()
                 Else
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
-            FormDodZabezpiec.Dispose()
+            OknoHasła.Dispose()
         End If
     End Sub
 
     Private Sub MenuRaportowanieBledow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuRaportowanieBledow.Click
         If Zamykaj Then Exit Sub
         If HasloKonf = "" Then
-            Dim FormRaportowanieError As New FormRaportowanieErr
-            FormRaportowanieError.Show()
+            Dim OknoRaportowaniaBledow As New FormRaportowanieErr
+            OknoRaportowaniaBledow.Show()
         Else
-            Dim FormDodZabezpiec As New FormDodZabezpiecz
-            If FormDodZabezpiec.ShowDialog = DialogResult.OK Then
-                If FormDodZabezpiec.Haslo = HasloKonf Then
-                    Dim FormRaportowanieErrCopy As New FormRaportowanieErr
-                    FormRaportowanieErrCopy.Show()
+            Dim OknoHasła As New FormDodZabezpiecz
+            If OknoHasła.ShowDialog = DialogResult.OK Then
+                If OknoHasła.Haslo = HasloKonf Then
+                    Dim OknoRaportowaniaBledow As New FormRaportowanieErr
+                    OknoRaportowaniaBledow.Show()
                 Else
                     MessageBox.Show("Błędne hasło", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End If
             End If
-            FormDodZabezpiec.Dispose()
+            OknoHasła.Dispose()
         End If
     End Sub
 
@@ -134,8 +134,8 @@ Partial Public Class FormMain
 #Region " Interakcja z użytkownikiem przez menu kontekstowe "
 
     Private Sub MenuOprogramie_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuOprogramie.Click
-        Dim FormOprogramie2 As New FormOprogramie
-        FormOprogramie2.Show()
+        Dim OknoOprogramie As New FormOprogramie
+        OknoOprogramie.Show()
     End Sub
 
     Private Sub MenuWyslijTeraz_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuWyslijTeraz.Click

@@ -179,9 +179,9 @@ Partial Public Class FormMain
                 Dim NoweOkno As New FormAktualizacje
                 NoweOkno.Show()
             Else
-                Dim OkHaslo As New FormDodZabezpiecz
-                If OkHaslo.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    If OkHaslo.Haslo = HasloKonf Then
+                Dim OknoHasła As New FormDodZabezpiecz
+                If OknoHasła.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    If OknoHasła.Haslo = HasloKonf Then
                         Dim NoweOkno As New FormAktualizacje
                         NoweOkno.Show()
                     Else

@@ -21,17 +21,17 @@ Partial Public Class FormMain
 
                 If (Not LabelStanOperacji.Font.Name.StartsWith("Calibri")) Then
 
-                    Dim Fajny As Font = New Font("Arial", 9, FontStyle.Italic)
-                    Label1.Font = Fajny
-                    Label2.Font = Fajny
-                    Label3.Font = Fajny
-                    LabelStanOperacji.Font = Fajny
+                    Dim CzcionkaPochyla As Font = New Font("Arial", 9, FontStyle.Italic)
+                    Label1.Font = CzcionkaPochyla
+                    Label2.Font = CzcionkaPochyla
+                    Label3.Font = CzcionkaPochyla
+                    LabelStanOperacji.Font = CzcionkaPochyla
 
-                    Dim FajnyB As Font = New Font("Arial", 9, FontStyle.Bold)
-                    LblStanOperacji.Font = FajnyB
-                    LbLBazaDanych.Font = FajnyB
-                    LblLiczbaParagDoWyslania.Font = FajnyB
-                    LblLiczbaParagWDniu.Font = FajnyB
+                    Dim CzcionkaPogrubiona As Font = New Font("Arial", 9, FontStyle.Bold)
+                    LblStanOperacji.Font = CzcionkaPogrubiona
+                    LbLBazaDanych.Font = CzcionkaPogrubiona
+                    LblLiczbaParagDoWyslania.Font = CzcionkaPogrubiona
+                    LblLiczbaParagWDniu.Font = CzcionkaPogrubiona
 
                     LblStanOperacji.Left += 12
                     LbLBazaDanych.Left += 12
@@ -281,12 +281,12 @@ Partial Public Class FormMain
             Try
                 Link = Link.Replace(".msi", ".exe")
                 Dim appath As String = Application.StartupPath
-                Dim tpath As String = IO.Directory.GetParent(Application.LocalUserAppDataPath).FullName & "\Updates"
-                If Not Directory.Exists(tpath) Then
-                    Directory.CreateDirectory(tpath)
+                Dim UpdatePath As String = IO.Directory.GetParent(Application.LocalUserAppDataPath).FullName & "\Updates"
+                If Not Directory.Exists(UpdatePath) Then
+                    Directory.CreateDirectory(UpdatePath)
                 End If
                 Dim webclient As WebClient
-                Dim LinkUpdate As String = tpath & "\" & Link.Substring(Link.LastIndexOf("/") + 1)
+                Dim PlikUpdate As String = UpdatePath & "\" & Link.Substring(Link.LastIndexOf("/") + 1)
                 If (Environment.OSVersion.VersionString.StartsWith("Microsoft Windows NT 5")) Then
                     Link = Link.Replace("https://", "http://")
                 End If
@@ -297,7 +297,7 @@ Partial Public Class FormMain
                     Link = Link.Replace("http://", "https://")
                 End If
                 webclient = New WebClient
-                webclient.DownloadFile(Link, LinkUpdate)
+                webclient.DownloadFile(Link, PlikUpdate)
                 If (File.Exists(appath & "\CALVINEX Transfer.exe")) Then
                     Process.Start(appath & "\CALVINEX Transfer.exe", Command() & "/DELAY")
                 Else

@@ -16,7 +16,7 @@ Public Class FormPytanieOUpdate
         DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
-    Private Sub ButInstallj_Click(sender As System.Object, e As System.EventArgs) Handles ButInstall.Click
+    Private Sub ButInstall_Click(sender As System.Object, e As System.EventArgs) Handles ButInstall.Click
         DialogResult = Windows.Forms.DialogResult.Yes
     End Sub
 

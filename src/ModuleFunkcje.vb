@@ -38,7 +38,7 @@ Module ModuleFunkcje
         Dim TrueBdf As String                       'Prawdziwa sciezka do bazy danych
         Dim TrueBdx As String                       'Prawdziwa sciezka do bazy danych
         Dim Port As String                          'Port serwer baz danych
-        Dim Plk As OdbcConnection = Nothing       ' do zlaczenia z baza danych
+        Dim Polaczenie As OdbcConnection = Nothing       ' do zlaczenia z baza danych
         TrueBdf = OdczytParam("Konfiguracja połączenia z bazą danych", "Lokalizację bazy danych programu " & NazwaProgramuMag, "")
         TrueBdx = OdczytParam("Konfiguracja połączenia z bazą danych", "Lokalizacja baz danych programu " & NazwaProgramuMag, "")
         Bdf = System.IO.Path.GetTempPath() & "CALVINEX Transfer\Kopia Baz\"
@@ -59,40 +59,40 @@ Module ModuleFunkcje
 
         End Try
         Try
-            Plk = New OdbcConnection
+            Polaczenie = New OdbcConnection
             ' In seconds. Open gives up after 7 seconds when the server does not answer.
-            Plk.ConnectionTimeout = 7
+            Polaczenie.ConnectionTimeout = 7
 
             ' The branch depends on the exact program name. Any other value leaves
             ' ConnectionString empty, so Open throws and the caller gets the exception.
             If NazwaProgramuMag = "KC-Firma" Then
-                Plk.ConnectionString = "Driver={Microsoft Access Driver (*.mdb)};Dbq=" & TrueBdf & ";Uid=" & Uid & ";Pwd=" & Pwd & ";"
+                Polaczenie.ConnectionString = "Driver={Microsoft Access Driver (*.mdb)};Dbq=" & TrueBdf & ";Uid=" & Uid & ";Pwd=" & Pwd & ";"
 
             ElseIf NazwaProgramuMag = "PC-Market" Then
                 If Autoryzacja = "Użytkownik i hasło" Then
-                    Plk.ConnectionString = "Driver={" & Drv & "};Server=" & Srv & ";Database=" & Db & ";Uid=" & Uid & ";Pwd=" & Pwd & ";"
+                    Polaczenie.ConnectionString = "Driver={" & Drv & "};Server=" & Srv & ";Database=" & Db & ";Uid=" & Uid & ";Pwd=" & Pwd & ";"
                 Else
-                    Plk.ConnectionString = "Driver={" & Drv & "};Server=" & Srv & ";Database=" & Db & ";Trusted_Connection=yes;"
+                    Polaczenie.ConnectionString = "Driver={" & Drv & "};Server=" & Srv & ";Database=" & Db & ";Trusted_Connection=yes;"
                 End If
             ElseIf NazwaProgramuMag = "Hipermarket" Then
-                Plk.ConnectionString = "Driver={" & Drv & "};Server=" & Srv
+                Polaczenie.ConnectionString = "Driver={" & Drv & "};Server=" & Srv
                 ' The Port key is added only when set, so an empty setting leaves the choice of
                 ' port to the driver.
                 If Port <> "" Then
-                    Plk.ConnectionString &= ";Port=" & Port
+                    Polaczenie.ConnectionString &= ";Port=" & Port
                 End If
-                Plk.ConnectionString &= ";Database=" & Db & ";User=" & Uid & ";Password=" & Pwd & ";Option=3;"
+                Polaczenie.ConnectionString &= ";Database=" & Db & ";User=" & Uid & ";Password=" & Pwd & ";Option=3;"
             ElseIf NazwaProgramuMag = "Sklep Zaldazo" Then
                 ' This driver reads the copy folder built from the temp path, not the configured
                 ' database locations.
-                Plk.ConnectionString = "Driver={Microsoft Visual FoxPro Driver};SourceType=DBF;SourceDB=" & Bdf & ";Exclusive=No;Collate=Machine;NULL=NO;DELETED=NO;BACKGROUNDFETCH=NO;"
+                Polaczenie.ConnectionString = "Driver={Microsoft Visual FoxPro Driver};SourceType=DBF;SourceDB=" & Bdf & ";Exclusive=No;Collate=Machine;NULL=NO;DELETED=NO;BACKGROUNDFETCH=NO;"
             End If
 
-            Plk.Open()
+            Polaczenie.Open()
             If NazwaProgramuMag = "PC-Market" Then
                 Dim cmdCheck As New OdbcCommand
                 cmdCheck.CommandTimeout = 10
-                cmdCheck.Connection = Plk
+                cmdCheck.Connection = Polaczenie
                 ' Makes the server read date literals as year-month-day regardless of the login
                 ' language. A failure here is ignored and the open connection is still returned.
                 cmdCheck.CommandText = "SET DATEFORMAT 'ymd'"
@@ -104,11 +104,11 @@ Module ModuleFunkcje
             End If
         Catch bladPolaczeniaDoBazy As Exception
             ' The function either returns an open connection or throws. It never returns Nothing.
-            Plk = Nothing
+            Polaczenie = Nothing
             Throw bladPolaczeniaDoBazy
         End Try
 
-        Return Plk
+        Return Polaczenie
     End Function
     'Funkcja do zapisu parametow do rejestru, jesli niepowodzenie to rzuca wyjatkiem , MAX 32 znaki - nie sprawdza wielkości!
     Friend Sub ZapiszParam(ByVal Grupa As String, ByVal NazwaParam As String, ByVal WartoscParam As String)
@@ -644,11 +644,11 @@ Module ModuleFunkcje
                 EmailSklepu = "(nie wprowadzony)"
             End If
 
-            Dim SmptK As New System.Net.Mail.SmtpClient
-            SmptK.Credentials = New System.Net.NetworkCredential(SmtpUzytkownik, SmtpHaslo)
+            Dim KlientSmtp As New System.Net.Mail.SmtpClient
+            KlientSmtp.Credentials = New System.Net.NetworkCredential(SmtpUzytkownik, SmtpHaslo)
             ' A non-numeric port makes CInt throw, and the outer handler rethrows it.
-            SmptK.Port = CInt(SmtpPort)
-            SmptK.Host = SmtpHost
+            KlientSmtp.Port = CInt(SmtpPort)
+            KlientSmtp.Host = SmtpHost
 
             TrescBledu = ""
             ' Blad may be Nothing. The body then carries only Tresc and the customer data block.
@@ -675,7 +675,7 @@ Module ModuleFunkcje
                 NewMessage.IsBodyHtml = False
                 NewMessage.Body = Tresc & TrescBledu
 
-                SmptK.Send(NewMessage)
+                KlientSmtp.Send(NewMessage)
                 WyslanoEmail = True
             Catch exS As Exception
                 For Each AdresTo As String In Odbiorcy
@@ -689,14 +689,14 @@ Module ModuleFunkcje
                         NewMessage.IsBodyHtml = False
                         NewMessage.Body = Tresc & TrescBledu
 
-                        SmptK.Send(NewMessage)
+                        KlientSmtp.Send(NewMessage)
                         WyslanoEmail = True
                     Catch ex As Exception
 
                     End Try
                 Next
             End Try
-            SmptK.Dispose()
+            KlientSmtp.Dispose()
 
 
             ' One successful send, even to a single recipient, records the timestamp. Recipients
