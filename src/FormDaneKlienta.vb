@@ -74,7 +74,7 @@ Public Class FormDaneKlienta
                 ' "A" CRLF "B".
                 For licz As Integer = 1 To 6
                     If licz > 1 Then Koma.CommandText &= " + "
-                    Koma.CommandText &= "IIF(ISNULL(`Nazwa" & CStr(licz) & "`),'',CHR(13) + CHR(10) + `Nazwa" & CStr(licz) & "`) "
+                    Koma.CommandText &= "IIF(ISNULL(`Nazwa" & licz & "`),'',CHR(13) + CHR(10) + `Nazwa" & licz & "`) "
                 Next licz
                 Koma.CommandText &= vbCrLf & "FROM `Konfig`" & vbCrLf
                 Me.TextNazwaFirmy.Text = Koma.ExecuteScalar

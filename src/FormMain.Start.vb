@@ -87,7 +87,7 @@ Partial Public Class FormMain
         ' which matches no switch and falls to tray mode. Two spaces between switches add an empty
         ' element, so the two-switch branches no longer match. Switches are compared
         ' case-insensitively through ToUpper.
-        TablicaParam = Microsoft.VisualBasic.Command.Split(New Char() {CChar(" ")})
+        TablicaParam = Microsoft.VisualBasic.Command.Split(New Char() {" "c})
         If TablicaParam.Length = 1 AndAlso (TablicaParam(0).ToUpper = "/KONF_HIPERMARKET" Or TablicaParam(0).ToUpper = "/KONF-HIPERMARKET" Or TablicaParam(0).ToUpper = "/KONFHIPERMARKET" Or TablicaParam(0).ToUpper = "/HIPERMARKET") Then
             ' If the password dialog is cancelled, or the password is wrong, the settings window
             ' is not opened, but the program still closes afterwards.

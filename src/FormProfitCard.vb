@@ -192,7 +192,7 @@ Public Class FormProfitCard
         ' while the window stays open.
         ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Adres serwera ProfitCard", ComboAdresSerwera.Text)
         ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Identyfikator placówki", TextIdPlacowki.Text)
-        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Okres sprawdzania dostępności nowych paragonów do wysłania", CStr(NumericOkresSprawdz.Value))
+        ZapiszParam("Konfiguracja połączenia z serwerem ProfitCard", "Okres sprawdzania dostępności nowych paragonów do wysłania", NumericOkresSprawdz.Value)
         InfoLog("Zapis konfiguracji połączenia z serwerem ProfitCard|" & ComboAdresSerwera.Text & "|" & TextIdPlacowki.Text & "|" & NumericOkresSprawdz.Text)
 
         If TextIdPlacowki.Text.Trim = "" Then

@@ -109,7 +109,6 @@ Public Class FormRaportowanieErr
                 SMTP.Host = TextEmailAdresSmtp.Text
 
                 Dim email_wiad As New MailMessage
-                email_wiad = New MailMessage
                 email_wiad.From = New MailAddress(TextEmailLogin.Text, TextEMailNazwa.Text) 'Wysyłający
 
                 For Each AdresOdbiorcy As String In AdresyOdbiorcow

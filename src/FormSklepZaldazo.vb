@@ -106,7 +106,6 @@ Public Class FormSklepZaldazo
     Private Function Test(ByVal PokazujInformacje As Boolean) As Boolean
 
 
-        Dim TestPolaczenie As Boolean
         Dim LiczbaKartRecord As Integer
         Dim LiczbaKartRecordOdDaty As Integer
         Dim LiczbaTowarow As Integer

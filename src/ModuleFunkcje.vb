@@ -662,7 +662,6 @@ Module ModuleFunkcje
             ' single sends are ignored.
             Try
                 Dim NewMessage As New MailMessage
-                NewMessage = New MailMessage()
 
                 ' The SMTP user name is also the sender address, so it must parse as an e-mail
                 ' address. Otherwise both attempts fail, nothing is sent and no timestamp is
@@ -681,7 +680,6 @@ Module ModuleFunkcje
                 For Each AdresTo As String In Odbiorcy
                     Try
                         Dim NewMessage As New MailMessage
-                        NewMessage = New MailMessage()
 
                         NewMessage.From = New MailAddress(SmtpUzytkownik, SmtpPrzedstawiajace)
                         NewMessage.To.Add(New MailAddress(AdresTo.Trim()))
