@@ -82,7 +82,7 @@ Public Class FormHipermarket
   Private Sub SprawdzSterownik()
     Dim DriverKey As RegistryKey
     Try
-      DriverKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\ODBC\\ODBCINST.INI", False)
+      DriverKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\ODBC\ODBCINST.INI", False)
       If DriverKey IsNot Nothing Then
         Dim TestSterownik As Boolean = False
         Dim Wersja As String

@@ -117,7 +117,7 @@ Module ModuleFunkcje
             ' Writes always go under the current application name. After a rename, the first write
             ' to a group creates it under the new name, and from then on reads of that group no
             ' longer fall back to the old tree.
-            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
             SubKey.SetValue(NazwaParam, WartoscParam)
         Catch bladZapisuParam As Exception
             Throw bladZapisuParam
@@ -128,7 +128,7 @@ Module ModuleFunkcje
     Friend Sub ZapiszParam(ByVal Grupa As String, ByVal PodGrupa As String, ByVal NazwaParam As String, ByVal WartoscParam As String)
         Try
             Dim SubKey As Microsoft.Win32.RegistryKey
-            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa & "\\" & PodGrupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa & "\" & PodGrupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
             SubKey.SetValue(NazwaParam, WartoscParam)
         Catch bladZapisuParam As Exception
             Throw bladZapisuParam
@@ -139,13 +139,13 @@ Module ModuleFunkcje
         Dim sTmp As String
         Dim ParamKey As Microsoft.Win32.RegistryKey
         Try
-            ParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa, False)
+            ParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa, False)
             ' The old application name is used only when the whole group key is missing under the
             ' new name. If the group exists but lacks this value, the default is returned and the
             ' old tree is not searched.
             If ParamKey Is Nothing Then
                 Dim StaryParamKey As Microsoft.Win32.RegistryKey
-                StaryParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\PELRIMEX\\" & NazwaStarejApl & "\\" & Grupa, False)  'Odczyyt z wartoscia domyslna, ale nadpisana w rejestrzez poprzedniej nazwy aplikacji
+                StaryParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\PELRIMEX\" & NazwaStarejApl & "\" & Grupa, False)  'Odczyyt z wartoscia domyslna, ale nadpisana w rejestrzez poprzedniej nazwy aplikacji
                 If StaryParamKey Is Nothing Then
                     Return WartoscDomyslna
                 End If
@@ -168,10 +168,10 @@ Module ModuleFunkcje
         Dim ParamKey As Microsoft.Win32.RegistryKey
         Dim StaryParamKey As Microsoft.Win32.RegistryKey
         Try
-            ParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa & "\\" & PodGrupa, False)
+            ParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa & "\" & PodGrupa, False)
             ' Same fallback rule as the two-argument overload, applied to the subgroup key.
             If ParamKey Is Nothing Then
-                StaryParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\\PELRIMEX\\" & NazwaStarejApl & "\\" & Grupa & "\\" & PodGrupa, False)  'Odczyyt z wartoscia domyslna, ale nadpisana w rejestrzez poprzedniej nazwy aplikacji
+                StaryParamKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\PELRIMEX\" & NazwaStarejApl & "\" & Grupa & "\" & PodGrupa, False)  'Odczyyt z wartoscia domyslna, ale nadpisana w rejestrzez poprzedniej nazwy aplikacji
                 If StaryParamKey Is Nothing Then
                     Return WartoscDomyslna
                 End If
@@ -194,7 +194,7 @@ Module ModuleFunkcje
         Dim Lista() As String = Nothing
 
         Try
-            KeyParam = Registry.CurrentUser.OpenSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa, False)
+            KeyParam = Registry.CurrentUser.OpenSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa, False)
             ' When the group key does not exist, this returns Nothing, not an empty array, and
             ' callers must check before iterating. There is no fallback to the old application
             ' name here.
@@ -212,7 +212,7 @@ Module ModuleFunkcje
         Dim Lista() As String = Nothing
 
         Try
-            KeyParam = Registry.CurrentUser.OpenSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa & "\\" & PodGrupa, False)
+            KeyParam = Registry.CurrentUser.OpenSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa & "\" & PodGrupa, False)
             If Not KeyParam Is Nothing Then
                 Lista = KeyParam.GetValueNames()
             End If
@@ -225,7 +225,7 @@ Module ModuleFunkcje
     Friend Sub UsunParam(ByVal Grupa As String, ByVal NazwaParam As String)
         Try
             Dim SubKey As Microsoft.Win32.RegistryKey
-            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
             ' CreateSubKey makes the key if it is absent, and DeleteValue with False does not
             ' throw for a missing value. Deleting a nonexistent parameter therefore succeeds
             ' quietly.
@@ -238,7 +238,7 @@ Module ModuleFunkcje
     Friend Sub UsunParam(ByVal Grupa As String, ByVal PodGrupa As String, ByVal NazwaParam As String)
         Try
             Dim SubKey As Microsoft.Win32.RegistryKey
-            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa & "\\" & PodGrupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa & "\" & PodGrupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
             SubKey.DeleteValue(NazwaParam, False)
         Catch bladUsunieciaParametru As Exception
             Throw bladUsunieciaParametru
@@ -248,7 +248,7 @@ Module ModuleFunkcje
     Friend Sub UsunGrupeParam(ByVal Grupa As String)
         Try
             Dim SubKey As Microsoft.Win32.RegistryKey
-            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\PELRIMEX\" & NazwaApl, RegistryKeyPermissionCheck.ReadWriteSubTree)
             ' DeleteSubKeyTree with False does not throw when the group is absent. When present,
             ' the whole subtree, including its subgroups, is removed.
             SubKey.DeleteSubKeyTree(Grupa, False)
@@ -260,7 +260,7 @@ Module ModuleFunkcje
     Friend Sub UsunGrupeParam(ByVal Grupa As String, ByVal PodGrupa As String)
         Try
             Dim SubKey As Microsoft.Win32.RegistryKey
-            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\\PELRIMEX\\" & NazwaApl & "\\" & Grupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            SubKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\PELRIMEX\" & NazwaApl & "\" & Grupa, RegistryKeyPermissionCheck.ReadWriteSubTree)
             SubKey.DeleteSubKeyTree(PodGrupa, False)
         Catch bladUsunieciaParametru As Exception
             Throw bladUsunieciaParametru

@@ -21,11 +21,11 @@ Friend Module Pomocnik
     Friend Sub Wyczysc()
         ' Mono keeps each opened key in memory under the exact path text, so the values are cleared one by one
         ' through the paths that the program itself opens (ZapiszParam, OdczytParam).
-        Dim Baza As String = "SOFTWARE\\PELRIMEX\\" & NazwaApl
+        Dim Baza As String = "SOFTWARE\PELRIMEX\" & NazwaApl
         For Each Grupa As String In Registry.CurrentUser.CreateSubKey(Baza).GetSubKeyNames
-            WyczyscKlucz(Baza & "\\" & Grupa)
-            For Each PodGrupa As String In Registry.CurrentUser.OpenSubKey(Baza & "\\" & Grupa).GetSubKeyNames
-                WyczyscKlucz(Baza & "\\" & Grupa & "\\" & PodGrupa)
+            WyczyscKlucz(Baza & "\" & Grupa)
+            For Each PodGrupa As String In Registry.CurrentUser.OpenSubKey(Baza & "\" & Grupa).GetSubKeyNames
+                WyczyscKlucz(Baza & "\" & Grupa & "\" & PodGrupa)
             Next
         Next
         Zamykaj = False : Dzialaj = False : NazwaProgramuMag = Nothing

@@ -18,9 +18,9 @@ Public Class PrzelacznikiTests
 
     Private Function Uruchom(ByVal Przelaczniki As String, Optional ByVal Proxy As String = "") As Process
         ' Mono writes settings to disk a while after they are set; the program's process reads them from there.
-        Dim Baza As String = "SOFTWARE\\PELRIMEX\\" & NazwaApl
+        Dim Baza As String = "SOFTWARE\PELRIMEX\" & NazwaApl
         For Each Grupa As String In Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza).GetSubKeyNames
-            Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza & "\\" & Grupa).Flush()
+            Microsoft.Win32.Registry.CurrentUser.OpenSubKey(Baza & "\" & Grupa).Flush()
         Next
         Dim Program As String = Path.Combine(Serwer.Katalog, "src", "bin", "Debug", "net48", "MRTransferApplication.exe")
         Dim Start As New ProcessStartInfo("mono", """" & Program & """ " & Przelaczniki) With {.UseShellExecute = False, .RedirectStandardError = True}
