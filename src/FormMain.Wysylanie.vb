@@ -48,20 +48,20 @@ Partial Public Class FormMain
 
         Dim DokIdPrzed As String
         Dim TypDok As String
-        Dim DokTypPrzed As String
+        Dim DokKasjer As String
         Dim DataDok As DateTime
         Dim DokRazem As Decimal
         Dim DokRejestr As String
         Dim DokNrDok As String
-        Dim DokModul As String
+        Dim DokKodKarty As String
         Dim DokGodzina As Integer
         Dim DokMinuta As Integer
         Dim DokSekunda As Integer
 
         Dim PozIlosc As Decimal
         Dim PozWartosc As Decimal
-        Dim PozRabat As Decimal
-        Dim PozDokRabat As Decimal
+        Dim DokKwotaPelna As Decimal
+        Dim DokKwotaPremiowana As Decimal
         Dim PozEan As String
         Dim PozCena As Decimal
 
@@ -77,9 +77,9 @@ Partial Public Class FormMain
 
         Dim HttpZap As System.Net.HttpWebRequest
         Dim HttpZapStream As System.IO.Stream
-        Dim byte1 As Byte()
+        Dim BajtyZapytania As Byte()
         Dim resp As System.Net.HttpWebResponse
-        Dim prestrumien As System.IO.Stream
+        Dim StrumienOdpowiedzi As System.IO.Stream
         Dim reader As StreamReader
         Dim respFromServer As String
         Dim LocalStatusTransmisji As Boolean
@@ -89,9 +89,8 @@ Partial Public Class FormMain
         Dim DataSQL As New DateTime
 
         Dim ia As Integer
-        Dim PozTmpStr As String
 
-        Dim ArrlIstaWykluczonychGrupTowarowych As String()
+        Dim WykluczoneGrupyTowarowe As String()
         Dim Wykluczajto As Boolean
 
         'odczyt parametrow z pliku konfiguracyjnego
@@ -302,7 +301,7 @@ Partial Public Class FormMain
 
         Dim StrSrvUpdaterDoLogow As String = ""
         Dim StrConn As OdbcConnection = Nothing
-        Dim StrConn2 As OdbcConnection = Nothing
+        Dim PolaczeniePozycji As OdbcConnection = Nothing
         Try
 
             IkonaTray.Text = NazwaApl & " - łączenie z bazą danych "
@@ -1373,7 +1372,7 @@ Partial Public Class FormMain
             End If
 
             'znalezienie nowych paragonów do wysłania
-            ArrlIstaWykluczonychGrupTowarowych = Nothing
+            WykluczoneGrupyTowarowe = Nothing
             If NazwaProgramuMag = "KC-Firma" Then
                 StrComm.CommandText = "SELECT `f`.`Id`" _
                     & vbCrLf & "   , `f`.`Nr`" _
@@ -1410,7 +1409,7 @@ Partial Public Class FormMain
                 StrComm.CommandText = StrComm.CommandText _
                     & "ORDER BY `f`.`Id`"
 
-                If Wykluczajto Then ArrlIstaWykluczonychGrupTowarowych = OdczytListyParam("Wykluczone grupy towarowe")
+                If Wykluczajto Then WykluczoneGrupyTowarowe = OdczytListyParam("Wykluczone grupy towarowe")
 
             ElseIf NazwaProgramuMag = "PC-Market" Then
 
@@ -1569,10 +1568,10 @@ Partial Public Class FormMain
                 TimerMiganiaIkony.Enabled = True
                 Application.DoEvents()
 
-                StrConn2 = DajPolaczenie()
+                PolaczeniePozycji = DajPolaczenie()
                 Dim PROReceiptCommand As New OdbcCommand
                 PROReceiptCommand.CommandTimeout = 30
-                PROReceiptCommand.Connection = StrConn2
+                PROReceiptCommand.Connection = PolaczeniePozycji
 
                 DokIdPrzed = "0"
                 DokNrDok = ""
@@ -1582,11 +1581,11 @@ Partial Public Class FormMain
                 DokMinuta = 0
                 DokSekunda = 0
                 DokRazem = 0
-                PozRabat = 0
-                DokModul = ""
+                DokKwotaPelna = 0
+                DokKodKarty = ""
                 DokRejestr = ""
-                DokTypPrzed = ""
-                PozDokRabat = 0
+                DokKasjer = ""
+                DokKwotaPremiowana = 0
                 ZapParItem = ""
                 PozEan = ""
                 PozIlosc = 0
@@ -1616,8 +1615,7 @@ Partial Public Class FormMain
                     Try
                         Dim tabeczkaDok As String() = DokNrDok.Split(";"c)
                         If tabeczkaDok.Length >= 4 Then
-                            Dim tmpdatestamp As DateTime = New DateTime(1970, 1, 1, 0, 0, 0)
-                            DataSQL = tmpdatestamp.AddMilliseconds(CLng(tabeczkaDok(3)))
+                            DataSQL = New DateTime(1970, 1, 1, 0, 0, 0).AddMilliseconds(CLng(tabeczkaDok(3)))
                             DokNrDok = tabeczkaDok(1) & "/" & tabeczkaDok(2)
                         End If
                     Catch ex As Exception
@@ -1625,11 +1623,11 @@ Partial Public Class FormMain
 
                     DokRazem = ReceiptReaderEx.Item("Wartosc")
 
-                    If Not IsDBNull(ReceiptReaderEx.Item("KodKarty")) Then DokModul = ReceiptReaderEx.Item("KodKarty")
+                    If Not IsDBNull(ReceiptReaderEx.Item("KodKarty")) Then DokKodKarty = ReceiptReaderEx.Item("KodKarty")
 
                     If NazwaProgramuMag = "KC-Firma" Or NazwaProgramuMag = "PC-Market" Then
                         DokRejestr = ReceiptReaderEx.Item("Kasa")
-                        DokTypPrzed = ReceiptReaderEx.Item("Kasjer")
+                        DokKasjer = ReceiptReaderEx.Item("Kasjer")
                     End If
                     If NazwaProgramuMag = "PC-Market" Then
                         TypDok = ReceiptReaderEx.Item("Typ")
@@ -1637,8 +1635,8 @@ Partial Public Class FormMain
 
                     UnixTimeStamp = CLng((Now - New DateTime(1970, 1, 1, 0, 0, 0)).TotalSeconds)
 
-                    PozDokRabat = 0
-                    PozRabat = 0
+                    DokKwotaPremiowana = 0
+                    DokKwotaPelna = 0
                     ZapParItem = ""
                     PozEan = ""
                     PozIlosc = 0
@@ -1841,8 +1839,8 @@ Partial Public Class FormMain
                             If Wykluczajto Then
                                 RabatowanieAvlb = 1
                                 'sprawdzenie listy wykluczonych grup
-                                If ArrlIstaWykluczonychGrupTowarowych IsNot Nothing _
-                                    AndAlso Array.IndexOf(ArrlIstaWykluczonychGrupTowarowych, IdGrupy) >= 0 Then
+                                If WykluczoneGrupyTowarowe IsNot Nothing _
+                                    AndAlso Array.IndexOf(WykluczoneGrupyTowarowe, IdGrupy) >= 0 Then
                                     RabatowanieAvlb = 0
                                 End If
                             End If
@@ -1850,21 +1848,20 @@ Partial Public Class FormMain
                             If Not IsDBNull(PROReceiptPozReaderEx.Item("TypTowaru")) AndAlso PROReceiptPozReaderEx.Item("TypTowaru") = 1 Then
                                 'opakowania zwrotne
                                 If RabatowanieAvlb = 1 Then
-                                    If PozIlosc > 0 And Not CzyUslugiPremiowanejKwoty Then PozDokRabat = PozDokRabat + PozWartosc
-                                    If PozIlosc < 0 And Not CzyUslugiZwrotnePremiowanejKwoty Then PozDokRabat = PozDokRabat + PozWartosc
+                                    If PozIlosc > 0 And Not CzyUslugiPremiowanejKwoty Then DokKwotaPremiowana = DokKwotaPremiowana + PozWartosc
+                                    If PozIlosc < 0 And Not CzyUslugiZwrotnePremiowanejKwoty Then DokKwotaPremiowana = DokKwotaPremiowana + PozWartosc
                                 End If
-                                If PozIlosc > 0 And Not CzyUslugiPelnejKwoty Then PozRabat = PozRabat + PozWartosc
-                                If PozIlosc < 0 And Not CzyUslugiZwrotnePelnejKwoty Then PozRabat = PozRabat + PozWartosc
+                                If PozIlosc > 0 And Not CzyUslugiPelnejKwoty Then DokKwotaPelna = DokKwotaPelna + PozWartosc
+                                If PozIlosc < 0 And Not CzyUslugiZwrotnePelnejKwoty Then DokKwotaPelna = DokKwotaPelna + PozWartosc
                             Else
                                 'pozycja paragonowa
-                                PozRabat = PozRabat + PozWartosc
-                                If RabatowanieAvlb = 1 Then PozDokRabat = PozDokRabat + PozWartosc
+                                DokKwotaPelna = DokKwotaPelna + PozWartosc
+                                If RabatowanieAvlb = 1 Then DokKwotaPremiowana = DokKwotaPremiowana + PozWartosc
                             End If
 
-                            PozTmpStr = ZapParItem & "&transaction_items[" & PozCntr & "][code]=" & PozEan.Trim
-                            PozTmpStr = PozTmpStr & "&transaction_items[" & PozCntr & "][amount]=" & PozIlosc.ToString("0.000").Replace(",", ".")
-                            PozTmpStr = PozTmpStr & "&transaction_items[" & PozCntr & "][value]=" & PozCena.ToString("0.00").Replace(",", ".")
-                            ZapParItem = PozTmpStr
+                            ZapParItem = ZapParItem & "&transaction_items[" & PozCntr & "][code]=" & PozEan.Trim
+                            ZapParItem = ZapParItem & "&transaction_items[" & PozCntr & "][amount]=" & PozIlosc.ToString("0.000").Replace(",", ".")
+                            ZapParItem = ZapParItem & "&transaction_items[" & PozCntr & "][value]=" & PozCena.ToString("0.00").Replace(",", ".")
                             PozString.Append(PozEan.Trim)
                             PozString.Append(PozIlosc.ToString("0.000").Replace(",", "."))
                             PozString.Append(PozCena.ToString("0.00").Replace(",", "."))
@@ -1920,45 +1917,45 @@ Partial Public Class FormMain
                     PROReceiptPozReaderEx.Close()
 
                     'przygotowanie zapytania do serwera
-                    Dim StrTmpZmienna2 As New StringBuilder
+                    Dim DaneDoHasha As New StringBuilder
 
-                    StrTmpZmienna2.Append("AddPoints")
-                    StrTmpZmienna2.Append(UnixTimeStamp.ToString())
-                    StrTmpZmienna2.Append(MD5Hash("AddPoints" & UnixTimeStamp))
-                    StrTmpZmienna2.Append(NrPlacowki.Trim)
-                    StrTmpZmienna2.Append(TypDok & DokIdPrzed & "_" & DataSQL.ToString("yyyyMMdd"))
-                    StrTmpZmienna2.Append(DokModul.ToString())
-                    StrTmpZmienna2.Append(DataSQL.ToString("yyyy-MM-dd HH:mm:ss"))
-                    StrTmpZmienna2.Append(PozDokRabat.ToString("0.00000").Replace(",", "."))
+                    DaneDoHasha.Append("AddPoints")
+                    DaneDoHasha.Append(UnixTimeStamp.ToString())
+                    DaneDoHasha.Append(MD5Hash("AddPoints" & UnixTimeStamp))
+                    DaneDoHasha.Append(NrPlacowki.Trim)
+                    DaneDoHasha.Append(TypDok & DokIdPrzed & "_" & DataSQL.ToString("yyyyMMdd"))
+                    DaneDoHasha.Append(DokKodKarty)
+                    DaneDoHasha.Append(DataSQL.ToString("yyyy-MM-dd HH:mm:ss"))
+                    DaneDoHasha.Append(DokKwotaPremiowana.ToString("0.00000").Replace(",", "."))
 
                     ZapPar = "action=AddPoints" & "&timestamp=" & UnixTimeStamp & "&key=" & MD5Hash("AddPoints" & UnixTimeStamp)
                     ZapPar = ZapPar & "&pos_id=" & NrPlacowki.Trim
                     ZapPar = ZapPar & "&utn=" & Uri.EscapeDataString(TypDok & DokIdPrzed & "_" & DataSQL.ToString("yyyyMMdd"))
-                    ZapPar = ZapPar & "&card_nr=" & DokModul
+                    ZapPar = ZapPar & "&card_nr=" & DokKodKarty
                     ZapPar = ZapPar & "&date=" & Uri.EscapeDataString(DataSQL.ToString("yyyy-MM-dd HH:mm:ss"))
-                    ZapPar = ZapPar & "&value=" & PozDokRabat.ToString("0.00000").Replace(",", ".")
+                    ZapPar = ZapPar & "&value=" & DokKwotaPremiowana.ToString("0.00000").Replace(",", ".")
 
                     If CzyUslugiPelnejKwoty Or CzyUslugiZwrotnePelnejKwoty Then
-                        ZapPar = ZapPar & "&value_full=" & PozRabat.ToString("0.00000").Replace(",", ".")
-                        StrTmpZmienna2.Append(PozRabat.ToString("0.00000").Replace(",", "."))
+                        ZapPar = ZapPar & "&value_full=" & DokKwotaPelna.ToString("0.00000").Replace(",", ".")
+                        DaneDoHasha.Append(DokKwotaPelna.ToString("0.00000").Replace(",", "."))
                     Else
                         ZapPar = ZapPar & "&value_full=" & DokRazem.ToString("0.00000").Replace(",", ".")
-                        StrTmpZmienna2.Append(DokRazem.ToString("0.00000").Replace(",", "."))
+                        DaneDoHasha.Append(DokRazem.ToString("0.00000").Replace(",", "."))
                     End If
 
                     ZapPar = ZapPar & "&receipt=" & Uri.EscapeDataString(DokNrDok.Trim)
-                    StrTmpZmienna2.Append(DokNrDok.ToString.Trim)
+                    DaneDoHasha.Append(DokNrDok.Trim)
 
                     If DokRejestr <> "" Then
                         ZapPar = ZapPar & "&cash_register_number=" & Uri.EscapeDataString(DokRejestr)
-                        StrTmpZmienna2.Append(DokRejestr.ToString)
+                        DaneDoHasha.Append(DokRejestr)
                     End If
-                    If DokTypPrzed <> "" Then
-                        ZapPar = ZapPar & "&cashiers_number=" & Uri.EscapeDataString(DokTypPrzed)
-                        StrTmpZmienna2.Append(DokTypPrzed.ToString)
+                    If DokKasjer <> "" Then
+                        ZapPar = ZapPar & "&cashiers_number=" & Uri.EscapeDataString(DokKasjer)
+                        DaneDoHasha.Append(DokKasjer)
                     End If
 
-                    StrHash = MD5Hash("<HASH_SALT>" & StrTmpZmienna2.ToString & PozString.ToString)
+                    StrHash = MD5Hash("<HASH_SALT>" & DaneDoHasha.ToString & PozString.ToString)
 
                     ZapPar = ZapPar & "&hash=" & Uri.EscapeDataString(StrHash) & ZapParItem
 
@@ -1971,7 +1968,7 @@ Partial Public Class FormMain
                         End With
                     End If
 
-                    byte1 = System.Text.Encoding.ASCII.GetBytes(ZapPar)
+                    BajtyZapytania = System.Text.Encoding.ASCII.GetBytes(ZapPar)
 
                     'wysłanie paragonu
                     Try
@@ -1979,13 +1976,13 @@ Partial Public Class FormMain
                         HttpZap.Method = "POST"
                         HttpZap.ContentType = "application/x-www-form-urlencoded"
                         HttpZap.KeepAlive = False
-                        HttpZap.ContentLength = byte1.Length
+                        HttpZap.ContentLength = BajtyZapytania.Length
                         HttpZap.Accept = "*/*"
                         HttpZap.AllowAutoRedirect = True
                         HttpZap.Timeout = 10000
 
                         HttpZapStream = HttpZap.GetRequestStream()
-                        HttpZapStream.Write(byte1, 0, byte1.Length)
+                        HttpZapStream.Write(BajtyZapytania, 0, BajtyZapytania.Length)
                         HttpZapStream.Close()
 
                         resp = HttpZap.GetResponse
@@ -1996,13 +1993,13 @@ Partial Public Class FormMain
                         If resp.StatusCode = HttpStatusCode.OK Then
 
                             resp.GetResponseStream()
-                            prestrumien = resp.GetResponseStream
-                            prestrumien.ReadTimeout = 10000
-                            reader = New StreamReader(prestrumien, System.Text.Encoding.UTF8)
+                            StrumienOdpowiedzi = resp.GetResponseStream
+                            StrumienOdpowiedzi.ReadTimeout = 10000
+                            reader = New StreamReader(StrumienOdpowiedzi, System.Text.Encoding.UTF8)
                             respFromServer = reader.ReadToEnd
 
                             reader.Close()
-                            prestrumien.Close()
+                            StrumienOdpowiedzi.Close()
 
                             respFromServer = System.Text.RegularExpressions.Regex.Unescape(respFromServer)
 
@@ -2092,8 +2089,8 @@ Partial Public Class FormMain
                     End Try
 
                 End While
-                StrConn2.Close()
-                StrConn2.Dispose()
+                PolaczeniePozycji.Close()
+                PolaczeniePozycji.Dispose()
             End If
 
             If Not LblStanOperacji.Text.StartsWith("błąd") Then
@@ -2118,8 +2115,8 @@ Partial Public Class FormMain
             LiczBladBazy += 1
             WyslijEmail("Wystąpił błąd podczas odczytu z bazy danych", ex, TypPowiadomieniaEmail.BladPolaczeniaZbaza)
             Try
-                StrConn2.Close()
-                StrConn2.Dispose()
+                PolaczeniePozycji.Close()
+                PolaczeniePozycji.Dispose()
             Catch ex2 As Exception
             End Try
             Try
@@ -2134,8 +2131,8 @@ Partial Public Class FormMain
             ErrLog("Wystąpił błąd podczas eksportu paragonów" & "|" & IIf(NazwaProgramuMag = "PC-Market", "POS-y:" & NrinboxOstatnieID & ", Kasy: " & NrRaportuFiskalnegoOstatnieID, NrParagonyOstatnieID) & "|" & ex.Message)
             WyslijEmail("Wystąpił błąd podczas eksportu paragonów", ex, TypPowiadomieniaEmail.BledyInne)
             Try
-                StrConn2.Close()
-                StrConn2.Dispose()
+                PolaczeniePozycji.Close()
+                PolaczeniePozycji.Dispose()
             Catch ex2 As Exception
             End Try
             Try
