@@ -17,7 +17,7 @@ Public Class FormAktualizacje
         Me.CheckAutoUpdateOptional.Checked = IIf(OdczytParam("Updates", "Automatycznie pobieraj aktualizacje opcjonalne", "True") = "True", True, False)
         If Me.CheckAutoUpdateOptional.Checked = False Then Me.CheckInformOptionalUpdate.Checked = IIf(OdczytParam("Updates", "Informuj o aktualizacjach opcjonalnych", "True") = "True", True, False)
         ' Any stored value other than "True" leaves the box unchecked.
-        Me.CheckDisplayDBBaloonTip.Checked = IIf(OdczytParam("Konfiguracja ogólna", "Wyświetlaj powiadomienia dotyczące bazy danych", "Fasle") = "True", True, False)
+        Me.CheckDisplayDBBaloonTip.Checked = IIf(OdczytParam("Konfiguracja ogólna", "Wyświetlaj powiadomienia dotyczące bazy danych", "False") = "True", True, False)
         Me.CheckDisplayBaloonTip.Checked = IIf(OdczytParam("Konfiguracja ogólna", "Wyświetlaj inne powiadomienia", "True") = "True", True, False)
     End Sub
     Private Sub ButOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOK.Click
